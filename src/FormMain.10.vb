@@ -7,13 +7,14 @@ Partial Public Class FormMain
     Friend WithEvents wbsBBS As System.Windows.Forms.WebBrowser
 
 
-    Private Sub rdbLangu_En_Click(sender As Object, e As EventArgs)
+    Private Sub rdbLangu_En_Click(sender As Object, e As EventArgs) Handles rdbLangu_En.Click, rdbLangu_Pu.Click, cbxInst_Half.Click, cbxInst_No.Click, cbxInst_Total.Click, cbxSplit_Space.Click, cbxSplit_newLine.Click,
+        rdbLangu_Ao.CheckedChanged, rdbLangu_Ch.CheckedChanged, rdbLangu_Do.CheckedChanged, rdbLangu_He.CheckedChanged, rdbLangu_Ta.CheckedChanged
         tbxProcessing.Text = ""
         theProcessStep = theDefStep
         saveProj()
     End Sub
 
-    Private Sub cbxMode_Auto_CheckedChanged_2(sender As Object, e As EventArgs)
+    Private Sub cbxMode_Auto_CheckedChanged_2(sender As Object, e As EventArgs) Handles cbxMode_Auto.Click, cbxMode_Hand.Click
         If cbxMode_Auto.Checked = True Then
             tbxTextHand.Text = ""
 
@@ -23,6 +24,9 @@ Partial Public Class FormMain
             tbxTextHand.Text = ""
 
         End If
+        tbxProcessing.Text = ""
+        theProcessStep = theDefStep
+        saveProj()
     End Sub
 
 
@@ -237,14 +241,14 @@ Partial Public Class FormMain
     End Sub
 
 
-    Private Sub tbxWav_LostFocus(sender As Object, e As EventArgs) Handles tbxWav.LostFocus
+    Private Sub tbxWav_LostFocus(sender As Object, e As EventArgs) Handles tbxWav.LostFocus, tbxTempleteTitleFile.LostFocus, tbxTextHand.LostFocus, tbxTextTras.LostFocus, tbxTitleFolder.LostFocus
 
         tbxProcessing.Text = ""
         theProcessStep = theDefStep
         saveProj()
     End Sub
 
-    Private Sub tbxWav_TextChanged(sender As Object, e As EventArgs) Handles tbxWav.TextChanged
+    Private Sub tbxWav_TextChanged(sender As Object, e As EventArgs) Handles tbxWav.TextChanged, tbxTempleteTitleFile.TextChanged, tbxTextHand.TextChanged, tbxTextTras.TextChanged, tbxTitleFolder.TextChanged
 
     End Sub
 

@@ -60,7 +60,7 @@ Partial Public Class FormMain
 
     Private theEnoughManey As Boolean = True
 
-    Private lastUseTime As DateTime = Convert.ToDateTime("2017-01-01")
+    Private lastUseTime As DateTime = System.Convert.ToDateTime("2017-01-01")
 
     Private useTimeFree As Integer = 0
     Private useType As String = "free"
@@ -171,7 +171,8 @@ Partial Public Class FormMain
 #Region "字幕步骤"
 
     Private Function setPtTState(ByVal a As Integer) As Integer
-
+        theTd_PiceToText_State = a
+        Return a
     End Function
 
 

@@ -21,7 +21,7 @@ Partial Public Class FormMain
         Dim API_KEY As String = "YOUR_API_KEY"
         Dim SECRET_KEY As String = "YOUR_SECRET_KEY"
 
-        Dim client As Baidu.Aip.Speech.Asr = New Baidu.Aip.Speech.Asr(API_KEY, SECRET_KEY)
+        Dim client As Baidu.Aip.Speech.Asr = New Baidu.Aip.Speech.Asr(APP_ID, API_KEY, SECRET_KEY)
         client.Timeout = 6000
 
 

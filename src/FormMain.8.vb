@@ -16,7 +16,7 @@ Partial Public Class FormMain
 
 
         'Here is PopCaption
-        If (rdbPrSc.Checked AndAlso IO.File.Exists(Trim(tbxTempleteTitleFile.Text)) AndAlso Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc") Or (rdbEdSc.Checked AndAlso IO.File.Exists(Trim(tbxTempleteTitleFile.Text)) AndAlso Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc") Then
+        If (rdbPrSc.Checked AndAlso IO.File.Exists(Trim(tbxTempleteTitleFile.Text)) AndAlso Strings.Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc") Or (rdbEdSc.Checked AndAlso IO.File.Exists(Trim(tbxTempleteTitleFile.Text)) AndAlso Strings.Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc") Then
             ' The text is always built from the fixed PopCaption.prSc in the program's
             ' Templetes folder. The chosen template file only decides whether this branch
             ' runs.
@@ -65,11 +65,11 @@ Partial Public Class FormMain
                 ' so the path is set before it is used.
                 Dim theTd_Track_All_Result_Part_End As String
 
-                If rdbPrSc.Checked = True And Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc" Then
+                If rdbPrSc.Checked = True And Strings.Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc" Then
                     theTd_Track_All_Result_Part_End = Trim(tbxTitleFolder.Text) & "\" & x & ".prSc"
                 End If
 
-                If rdbEdSc.Checked = True And Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc" Then
+                If rdbEdSc.Checked = True And Strings.Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc" Then
                     theTd_Track_All_Result_Part_End = Trim(tbxTitleFolder.Text) & "\" & x & ".edSc"
                 End If
 
@@ -101,10 +101,10 @@ Partial Public Class FormMain
                 Dim theTextTextFileToReplace As String
 
 
-                If rdbPrSc.Checked = True And Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc" Then
+                If rdbPrSc.Checked = True And Strings.Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc" Then
                     ' Drop the extension. For example, "D:\T\3.prSc" becomes "D:\T\3".
                     theTextTextFileToReplace = Strings.Left(theTd_Track_All_Result_Part_End, theTd_Track_All_Result_Part_End.Length - 5)
-                ElseIf rdbEdSc.Checked = True And Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc" Then
+                ElseIf rdbEdSc.Checked = True And Strings.Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc" Then
                     theTextTextFileToReplace = Strings.Left(theTd_Track_All_Result_Part_End, theTd_Track_All_Result_Part_End.Length - 4)
                 End If
 
@@ -145,7 +145,7 @@ Partial Public Class FormMain
             Next
 
 
-            If Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc" Then
+            If Strings.Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc" Then
                 ' For .edSc output only, a "[[[Title Start.]]]" line is put before every
                 ' segment marker.
                 theTd_Track_All_Result = Replace(theTd_Track_All_Result, "Dialogue: 3,<=Segment=>", vbCr & "[[[Title Start.]]]" & vbCr & "Dialogue: 3,<=Segment=>", 1, -1, vbBinaryCompare)
@@ -157,7 +157,7 @@ Partial Public Class FormMain
 
             ' Write ScFile
             ' Import Wav:
-            If File.Exists(Trim(tbxWav.Text)) AndAlso Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc" Then
+            If File.Exists(Trim(tbxWav.Text)) AndAlso Strings.Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc" Then
 
                 ' The audio placeholder is filled only when the wav exists and the template is
                 ' .prSc. Otherwise the Audio File line is removed below.
@@ -206,7 +206,7 @@ Partial Public Class FormMain
             '---------------------
 
             ' [Here is Srt Part]
-        ElseIf rdbPrSrt.Checked = True Or rdbVgSrt.Checked = True Or rdbHhSrt.Checked = True Or rdbFcSrt.Checked = True Then
+        ElseIf rdbPrSrt.Checked = True Or VgSrtRadio.Checked = True Or HhSrtRadio.Checked = True Or FcSrtRadio.Checked = True Then
 
 
             Dim theTextPerTitle As String = ""
@@ -317,13 +317,13 @@ Partial Public Class FormMain
                 Else
                     MsgBox("The Templates File is not FOUND: ", MsgBoxStyle.OkOnly, "confirm you want to Open Clone Setting Form")
                 End If
-            ElseIf rdbPrSc.Checked = True AndAlso (Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc") Then
+            ElseIf rdbPrSc.Checked = True AndAlso (Strings.Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc") Then
                 If cbxUILanguage.Checked = True Then
                     MsgBox("只支持标题轨生成 prSc" & vbCr & "但是模板文件为.edSc" & vbCrLf & "请到设置里 Set 克隆模板." & vbCrLf & "只克隆 .prSc 文件，不要克隆edSc文件" & vbCr & "Click Yes to open the Clone Setting.", MsgBoxStyle.OkOnly, "confirm you want to Open Clone Setting Form")
                 Else
                     MsgBox("Only Support Popcaption Generate .prSc When Titles Generating." & vbCrLf & "The Templates is .edsc" & vbCr & "Please Clone Your Templates to THE ONE WITH .prSc" & vbCr & "Click Yes to open the Clone Setting Form", MsgBoxStyle.OkOnly, "confirm you want to Open Clone Setting Form")
                 End If
-            ElseIf rdbEdSc.Checked = True AndAlso (Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc") Then
+            ElseIf rdbEdSc.Checked = True AndAlso (Strings.Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc") Then
                 If cbxUILanguage.Checked = True Then
                     MsgBox("只支持生成 edSc" & vbCr & "但是模板文件为.prSc" & vbCr & "请到设置里 Set 克隆模板." & vbCrLf & "只克隆 .edSc 文件，不要克隆prSc文件" & vbCr & "Click Yes to open the Clone Setting.", MsgBoxStyle.OkOnly, "confirm you want to Open Clone Setting Form")
                 Else

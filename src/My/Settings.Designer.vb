@@ -42,6 +42,111 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("service.example")> _
+        Public ReadOnly Property RootURL() As String
+            Get
+                Return CType(Me("RootURL"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("")> _
+        Public Property UserMail() As String
+            Get
+                Return CType(Me("UserMail"), String)
+            End Get
+            Set
+                Me("UserMail") = value
+            End Set
+        End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("")> _
+        Public Property PassWord() As String
+            Get
+                Return CType(Me("PassWord"), String)
+            End Get
+            Set
+                Me("PassWord") = value
+            End Set
+        End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")> _
+        Public Property RemAcc() As Boolean
+            Get
+                Return CType(Me("RemAcc"), Boolean)
+            End Get
+            Set
+                Me("RemAcc") = value
+            End Set
+        End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")> _
+        Public Property AutoLogin() As Boolean
+            Get
+                Return CType(Me("AutoLogin"), Boolean)
+            End Get
+            Set
+                Me("AutoLogin") = value
+            End Set
+        End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("")> _
+        Public Property ReferMail() As String
+            Get
+                Return CType(Me("ReferMail"), String)
+            End Get
+            Set
+                Me("ReferMail") = value
+            End Set
+        End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("0")> _
+        Public Property UseTimeFree() As Integer
+            Get
+                Return CType(Me("UseTimeFree"), Integer)
+            End Get
+            Set
+                Me("UseTimeFree") = value
+            End Set
+        End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("2017-01-01")> _
+        Public Property LastUseTime() As Date
+            Get
+                Return CType(Me("LastUseTime"), Date)
+            End Get
+            Set
+                Me("LastUseTime") = value
+            End Set
+        End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("free")> _
+        Public Property UseType() As String
+            Get
+                Return CType(Me("UseType"), String)
+            End Get
+            Set
+                Me("UseType") = value
+            End Set
+        End Property
     End Class
 End Namespace
 

@@ -1,0 +1,32 @@
+Imports System.Threading
+
+''' <summary>
+''' Pauses. On the UI thread (STA) the form keeps painting while it waits; a worker thread just
+''' sleeps.
+''' </summary>
+Module fl_Time
+
+    ''' <summary>
+    ''' Waits theTimes tenths of a second.
+    ''' </summary>
+    Public Sub Waiting(ByVal theTimes As Single)
+        WaitingMillionSeconds(theTimes * 100)
+    End Sub
+
+    Public Sub WaitingSeconds(ByVal theSeconds As Single)
+        WaitingMillionSeconds(theSeconds * 1000)
+    End Sub
+
+    Public Sub WaitingMillionSeconds(ByVal theMilliSeconds As Integer)
+        If Thread.CurrentThread.GetApartmentState() <> ApartmentState.STA Then
+            Thread.Sleep(Math.Max(theMilliSeconds, 0))
+            Exit Sub
+        End If
+        Dim theEnd As DateTime = DateTime.Now.AddMilliseconds(theMilliSeconds)
+        Do
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop While DateTime.Now < theEnd
+    End Sub
+
+End Module
