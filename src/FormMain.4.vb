@@ -6,9 +6,9 @@ Partial Public Class FormMain
 
 
     Private Function PiceToText2()
-        ' The count comes from the VocalS*.wav files, but each segment is read as 0.wav, 1.wav, …
-        ' so those numbered files must exist for every index below this count.
-        Dim theFileS() As String = IO.Directory.GetFiles(Trim(tbxWav.Text) & "\tmp\", "VocalS*.wav")
+        ' The pieces that SplitAudioToPice2 cut, <wav>_Time<i>_LINK.m4a, each with its start time in
+        ' <wav>_Time<i>_LINK.txt; they are read by index 0, 1, 2, …
+        Dim theFileS() As String = IO.Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*_LINK.m4a")
 
         Dim ia As Integer = 0
 
@@ -27,9 +27,9 @@ Partial Public Class FormMain
         Dim stw As StreamWriter
 
         For i As Integer = 0 To theFileS.Length - 1
-            ' Segment i uses i.wav for audio, i.time for its start offset and i.procestext for its
-            ' word timings.
-            Dim theWavfn As String = Trim(tbxWav.Text) & "\tmp\" & CStr(i) & ".wav"
+            ' Segment i uses its _LINK.m4a for audio, _LINK.txt for its start offset and
+            ' _LINK.procestext for its word timings.
+            Dim theWavfn As String = Trim(tbxWav.Text) & "_Time" & CStr(i) & "_LINK.m4a"
 
             '这一段向服务器中传送wav音频文件,传的是WAV分段文件
             Dim client As RestClient
@@ -67,7 +67,7 @@ Partial Public Class FormMain
                         res = client.Execute(request)
                         theRtn = res.Content
                         If theRtn <> "没有" Then
-                            Dim foTn As New StreamReader(Microsoft.VisualBasic.Left(theWavfn, theWavfn.Length - 4) & ".time")
+                            Dim foTn As New StreamReader(Microsoft.VisualBasic.Left(theWavfn, theWavfn.Length - 4) & ".txt")
                             ' The .time file holds the segment's start in seconds, and it is added
                             ' to every word time so the times run across the whole recording.
                             Dim theA_SecTime As Single = foTn.ReadToEnd
@@ -99,7 +99,7 @@ Partial Public Class FormMain
                                 ' last word of the piece.
                                 Dim atTots As Integer = Int(fl_String.GetAfter(m4.Item(0).Value, "startl"))
 
-                                Dim rt As New Regex(Chr(34) & ".+?" & Chr(34))
+                                Dim rt As New Regex("startl\d+")
                                 Dim m As MatchCollection
                                 m = rt.Matches(theStrw)
 
@@ -119,8 +119,8 @@ Partial Public Class FormMain
                                     For ij As Integer = 0 To theWordSt.Count - 1
                                         Dim theWd As struWord
                                         theWd.Word = vbTab & theWordSt.Item(ij)
-                                        ' Quote match 0 is skipped, so word ij takes its time from
-                                        ' match ij+1. For example, 250 with a 12.5 s offset gives
+                                        ' Match 0 (the piece's end) is skipped, so word ij takes its
+                                        ' time from match ij+1. For example, 250 with a 12.5 s offset gives
                                         ' 15.0 s.
                                         theWd.StartTime = CSng(Int(fl_String.GetAfter(m.Item(ij + 1).Value, "startl"))) / 100 + theA_SecTime
 
@@ -201,7 +201,7 @@ Partial Public Class FormMain
                     End While
 
                     '转换一个图片后，扣费，并把费用提示出来
-                    If useType = "Pay" Then
+                    If useType = "必须续费" Then
                         ' Each accepted segment costs 0.225 here before the server is told. For
                         ' example, 10 becomes 9.775, which is shown as 9.78.
                         theManey = theManey - 0.225
@@ -246,16 +246,16 @@ Partial Public Class FormMain
         Next i
 
         If cbxUILanguage.Checked = True Then
-            stw = New StreamWriter(Trim(tbxWav.Text) & "\tmp\论文正文" & Publics.getFileName_From_TotalPath(Trim(tbxWav.Text), "\") & ".txt")
+            stw = New StreamWriter(Trim(tbxTextTras.Text))
         Else
-            stw = New StreamWriter(Trim(tbxWav.Text) & "\tmp\Docx Text" & Publics.getFileName_From_TotalPath(Trim(tbxWav.Text), "\") & ".txt")
+            stw = New StreamWriter(Trim(tbxTextTras.Text))
         End If
-        Dim theXMLFi() As String = IO.Directory.GetFiles(Trim(tbxWav.Text) & "\tmp\", "*.procestext")
+        Dim theXMLFi() As String = IO.Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*_LINK.procestext")
 
         For [iS] As Integer = 0 To theXMLFi.Length - 1
             ' Files are opened by index, not from theXMLFi, so the combined text follows segment
             ' order 0, 1, 2, …
-            Dim stw2 As New StreamReader(Trim(tbxWav.Text) & "\tmp\" & CStr([iS]) & ".procestext")
+            Dim stw2 As New StreamReader(Trim(tbxWav.Text) & "_Time" & CStr([iS]) & "_LINK.procestext")
             Dim stwX As String = ""
             While 1 = 1
                 Dim stwc As String = stw2.ReadLine
@@ -302,7 +302,7 @@ Partial Public Class FormMain
         ' Every pass rereads all .procestext files from the start, because files may still be
         ' growing.
         While Not theTd_PiceToText_State = 2
-            Dim theVaicoFiles = IO.Directory.GetFiles(Trim(tbxWav.Text) & "\tmp\", "*.procestext")
+            Dim theVaicoFiles = IO.Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*_LINK.procestext")
             ' The start message appears once, at the first pass that finds any .procestext file.
             If FocusTop5 = False Then
                 If theVaicoFiles.Length > 0 Then

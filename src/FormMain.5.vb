@@ -154,7 +154,7 @@ Partial Public Class FormMain
 
                 pgbProcessing.Value = 2
 
-                Dim wordFiles() As String = Directory.GetFiles(Trim(tbxWav.Text) & "\text\", "*" & ".txt")
+                Dim wordFiles() As String = Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*_LINK.procestext")
 
                 If wordFiles.Length = 0 Then
                     If cbxUILanguage.Checked = True Then
@@ -177,9 +177,9 @@ Partial Public Class FormMain
                         pgbProcessing.Value = (m + 0) / wordFiles.Length * 100
                     End If
 
-                    ' Files are opened as voicetxt\0.txt to voicetxt\N-1.txt, where N is the
-                    ' number of .txt files in the text folder, so those names must exist.
-                    Dim sr As StreamReader = New StreamReader(Trim(tbxWav.Text) & "\voicetxt\" & CStr(m) & ".txt")
+                    ' Files are opened as <wav>_Time0_LINK.procestext to <wav>_Time<N-1>_LINK.procestext,
+                    ' where N is the number of those files, so the numbers must have no gaps.
+                    Dim sr As StreamReader = New StreamReader(Trim(tbxWav.Text) & "_Time" & CStr(m) & "_LINK.procestext")
 
                     Dim wordLineListTemp As New ArrayList
 
@@ -304,11 +304,11 @@ Partial Public Class FormMain
                     If rdbEdSc.Checked = True Then
                         ' orderInt gives each title file and its time file the same number, so
                         ' they pair up in output order.
-                        createTitleFile(Trim(tbxTempleteTitleFile.Text), wordLine.Word, Trim(tbxTitleFolder.Text) & "\" & CStr(orderInt) & "-ToEd-*.txt")
+                        createTitleFile(Trim(tbxTempleteTitleFile.Text), wordLine.Word, Trim(tbxTitleFolder.Text) & "\" & CStr(orderInt) & ".txt")
                     Else
-                        createTitleFile(Trim(tbxTempleteTitleFile.Text), wordLine.Word, Trim(tbxTitleFolder.Text) & "\" & CStr(orderInt) & "-To-Add-Ps-*.txt")
+                        createTitleFile(Trim(tbxTempleteTitleFile.Text), wordLine.Word, Trim(tbxTitleFolder.Text) & "\" & CStr(orderInt) & ".text")
                     End If
-                    createTitleTimeFile(wordLine.StartTime, wordLine.EndTime, Trim(tbxTitleFolder.Text) & "\" & CStr(orderInt) & "-Sh-*.png")
+                    createTitleTimeFile(wordLine.StartTime, wordLine.EndTime, Trim(tbxTitleFolder.Text) & "\" & CStr(orderInt) & ".tdTitle")
                     orderInt = orderInt + 1
 
                 Next

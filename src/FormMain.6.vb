@@ -292,7 +292,7 @@ Partial Public Class FormMain
                 end_time_string = CStr(CDbl(begime_string) + (theTempCharCount / 3.666))
 
                 accumulate_Step1 = accumulate_Step1 + 0.1 + (theTempCharCount / 3.666)
-                createTitleTimeFile(begime_string, end_time_string, Trim(tbxTitleFolder.Text) + "\" + b.ToString + ".title")
+                createTitleTimeFile(begime_string, end_time_string, Trim(tbxTitleFolder.Text) + "\" + b.ToString + ".tdTitle")
             Next
 
             fl_Time.Waiting(5)

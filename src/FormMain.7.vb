@@ -17,6 +17,7 @@ Partial Public Class FormMain
         ' Width is sized so each pixel covers 55/1800 s, the same ratio as px. A 110 s file gives
         ' 3600 pixels. px is computed before this line, so it still uses 1800.
         price1 = theDur / 55 * 1800
+        Directory.CreateDirectory(theImgCacheFolder)
         executeCMD_getINFO(Application.StartupPath, "ffmpeg -i """ & theWavFile & """ -filter_complex showwavespic=s=" & price1 & "x" & lazyVideoPixsWidth & ":colors=Sandybrown:split_channels=1 -frames:v 1 -y """ & theImgCacheFolder & "\ImgCache.png""")
         fl_Time.WaitingSeconds(1)
         Dim theImg As Bitmap

@@ -123,7 +123,7 @@ Partial Public Class FormMain
                                          "Dialogue: 3,<=Segment=>" & theTd_Track_All_Result_Part_End & "[Events]", 1, -1, vbBinaryCompare)
 
                 ' this part from Start.
-                Dim theDialogueStartEndPart As Single = CSng(fl_String.GetBetween(theTd_Track_All_Result_Part, "Format: Start, End, Style, Actor, MarginL, MarginR, MarginV, Effect, Text" & vbCr & "Video File: ", vbCr))
+                Dim theDialogueStartEndPart As Single = CSng(fl_String.GetBetween(theTempleteSc_All, "Format: Start, End, Style, Actor, MarginL, MarginR, MarginV, Effect, Text" & vbCr & "Video File: ", vbCr))
                 'Through functions
                 Dim theFrame As Integer = SiSheWuRu(theTitleStart * theDialogueStartEndPart)
                 thePart_To_Replace = "Dialogue: 6," & fl_String.GetBetween(theTd_Track_All_Result_Part, "Dialogue: 6,", ",Arial,140,0,") & ",Arial,140,0,"
@@ -180,23 +180,23 @@ Partial Public Class FormMain
 
             If cbxUILanguage.Checked = True Then
                 If cbxMode_Auto.Checked = True Then
-                    ' Auto mode writes under tbxWav and manual mode under tbxTextHand. The
+                    ' Auto mode writes beside tbxWav and manual mode beside tbxTextHand. The
                     ' language setting does not change the path or the content.
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & "\" & getFileName_From_TotalPath(Trim(tbxWav.Text), "\") & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
+                    Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
                     objStreamWriter.Write(theTempleteSc_All)
                     objStreamWriter.Close()
                 Else
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & "\" & getFileName_From_TotalPath(Trim(tbxTextHand.Text), "\") & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
+                    Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
                     objStreamWriter.Write(theTempleteSc_All)
                     objStreamWriter.Close()
                 End If
             Else
                 If cbxMode_Auto.Checked = True Then
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & "\" & getFileName_From_TotalPath(Trim(tbxWav.Text), "\") & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
+                    Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
                     objStreamWriter.Write(theTempleteSc_All)
                     objStreamWriter.Close()
                 Else
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & "\" & getFileName_From_TotalPath(Trim(tbxTextHand.Text), "\") & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
+                    Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
                     objStreamWriter.Write(theTempleteSc_All)
                     objStreamWriter.Close()
                 End If
@@ -230,9 +230,9 @@ Partial Public Class FormMain
 
                 'Anyway, just read it one by one.
                 Dim theTd_Track_All_New As String
-                ' The SRT formats still read each title's text from the per-title
-                ' "<index>.prSc" in the title folder, so that file must exist for every index.
-                theTd_Track_All_New = Trim(tbxTitleFolder.Text) & "\" & x & ".prSc"
+                ' The SRT formats read each title's text from the per-title title file
+                ' "<index>.text" in the title folder, so that file must exist for every index.
+                theTd_Track_All_New = Trim(tbxTitleFolder.Text) & "\" & x & ".text"
                 Dim theTd_Toread As New StreamReader(theTd_Track_All_New)
                 Dim theTd_Tocontent As String = theTd_Toread.ReadToEnd
 
@@ -249,7 +249,7 @@ Partial Public Class FormMain
                 ' Check theMinuteStr,
                 If theMinute < 10 Then theMinuteStr = "0" & theMinuteStr
                 Dim theSec As Single = theTitleStart - theHour * 3600 - theMinute * 60
-                Dim theSecStr As String = CStr(theSec)
+                Dim theSecStr As String = Format(theSec, "0.000")
                 ' The zero pad comes before the cut to 6 characters. That keeps two second
                 ' digits, the point and at most three decimals, as in "05.123".
                 If theSec < 10.0 Then theSecStr = "0" & theSecStr
@@ -269,7 +269,7 @@ Partial Public Class FormMain
                 ' Check theMinuteStr,
                 If theMinute < 10 Then theMinuteStr = "0" & theMinuteStr
                 theSec = theTitleEnd - theHour * 3600 - theMinute * 60
-                theSecStr = CStr(theSec)
+                theSecStr = Format(theSec, "0.000")
                 If theSec < 10.0 Then theSecStr = "0" & theSecStr
                 theSecStr = Strings.Left(theSecStr, 6)
 
@@ -288,21 +288,21 @@ Partial Public Class FormMain
             If cbxUILanguage.Checked = True Then
 
                 If cbxMode_Auto.Checked = True Then
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & "\" & getFileName_From_TotalPath(Trim(tbxWav.Text), "\") & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
+                    Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
                     objStreamWriter.Write(theSrtContent)
                     objStreamWriter.Close()
                 Else
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & "\" & getFileName_From_TotalPath(Trim(tbxTextHand.Text), "\") & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
+                    Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
                     objStreamWriter.Write(theSrtContent)
                     objStreamWriter.Close()
                 End If
             Else
                 If cbxMode_Auto.Checked = True Then
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & "\" & getFileName_From_TotalPath(Trim(tbxWav.Text), "\") & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
+                    Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
                     objStreamWriter.Write(theSrtContent)
                     objStreamWriter.Close()
                 Else
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & "\" & getFileName_From_TotalPath(Trim(tbxTextHand.Text), "\") & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
+                    Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
                     objStreamWriter.Write(theSrtContent)
                     objStreamWriter.Close()
                 End If
@@ -339,15 +339,15 @@ Partial Public Class FormMain
         If cbxUILanguage.Checked = True Then
             ' Process.Start opens the path with the program associated with its extension.
             If cbxMode_Auto.Checked = True Then
-                System.Diagnostics.Process.Start(Trim(tbxWav.Text) & "\.Subtitles From Titles.prSc")
+                System.Diagnostics.Process.Start(Trim(tbxWav.Text) & If(rdbPrSc.Checked Or rdbEdSc.Checked, ".Subtitles From Titles.prSc", ".Subtitles From Titles(Srt).srt"))
             Else
-                System.Diagnostics.Process.Start(Trim(tbxTextHand.Text) & "\.Subtitles From Titles.prSc")
+                System.Diagnostics.Process.Start(Trim(tbxTextHand.Text) & If(rdbPrSc.Checked Or rdbEdSc.Checked, ".Subtitles From Titles.prSc", ".Subtitles From Titles(Srt).srt"))
             End If
         Else
             If cbxMode_Auto.Checked = True Then
-                System.Diagnostics.Process.Start(Trim(tbxWav.Text) & "\.Subtitles From Titles.prSc")
+                System.Diagnostics.Process.Start(Trim(tbxWav.Text) & If(rdbPrSc.Checked Or rdbEdSc.Checked, ".Subtitles From Titles.prSc", ".Subtitles From Titles(Srt).srt"))
             Else
-                System.Diagnostics.Process.Start(Trim(tbxTextHand.Text) & "\.Subtitles From Titles.prSc")
+                System.Diagnostics.Process.Start(Trim(tbxTextHand.Text) & If(rdbPrSc.Checked Or rdbEdSc.Checked, ".Subtitles From Titles.prSc", ".Subtitles From Titles(Srt).srt"))
             End If
         End If
 

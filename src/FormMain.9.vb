@@ -156,9 +156,8 @@ Partial Public Class FormMain
             ' split. File.Delete on a missing file does not throw.
             System.IO.File.Delete(Trim(tbxWav.Text) & "\Temp_Proj.txt")
             Dim theUUID() As String
-            ' If the Temp folder is missing, GetFiles throws. The empty Catch then ends the
-            ' handler, and the rerun below never happens.
-            theUUID = Directory.GetFiles(Trim(tbxWav.Text) & "\Temp", "*.txt")
+            ' Everything the last run wrote beside the audio (<wav>_Time…) is removed first.
+            theUUID = Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*")
             For i As Integer = 0 To theUUID.Length - 1
                 File.Delete(theUUID(i))
             Next
@@ -210,9 +209,9 @@ Partial Public Class FormMain
                 theFilePath = Mid(openFile_User.FileName, 1, openFile_User.FileName.Length - theFileName.Length)
 
 
-                ' The folder name keeps the extension. For example, C:\a\ and song.txt give
-                ' C:\a\song.txt\Temp.
-                Dim theProjFolder As String = theFilePath & theFileName & "\Temp"
+                ' The folder is named without the extension. For example, C:\a\ and song.txt give
+                ' C:\a\song\Temp.
+                Dim theProjFolder As String = theFilePath & theFileNameNoEx & "\Temp"
                 Dim theProjFile As String = theFileNameNoEx
                 If Directory.Exists(theProjFolder) Then
                     '判断是否存在样式1的目录结构
@@ -324,9 +323,8 @@ Partial Public Class FormMain
             '判断字幕文件是否存在
             If cbxMode_Auto.Checked = True Then
                 Dim theUUID() As String
-                ' Auto mode needs at least one .txt under the Temp folder. If Temp is missing,
-                ' GetFiles throws and the empty Catch ends the click without a message.
-                theUUID = Directory.GetFiles(Trim(tbxWav.Text) & "\Temp", "*.txt")
+                ' Auto mode needs at least one recognised piece, <wav>_Time<n>_LINK.procestext.
+                theUUID = Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*_LINK.procestext")
                 If theUUID.Length > 0 Then
 
                     If File.Exists(Trim(tbxTempleteTitleFile.Text)) = True Then
