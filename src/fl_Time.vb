@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ''' <summary>
 ''' Pauses. On the UI thread (STA) the form keeps painting while it waits; a worker thread just
 ''' sleeps.
@@ -18,14 +16,14 @@ Module fl_Time
     End Sub
 
     Public Sub WaitingMillionSeconds(ByVal theMilliSeconds As Integer)
-        If Thread.CurrentThread.GetApartmentState() <> ApartmentState.STA Then
-            Thread.Sleep(Math.Max(theMilliSeconds, 0))
+        If System.Threading.Thread.CurrentThread.GetApartmentState() <> System.Threading.ApartmentState.STA Then
+            System.Threading.Thread.Sleep(Math.Max(theMilliSeconds, 0))
             Exit Sub
         End If
         Dim theEnd As DateTime = DateTime.Now.AddMilliseconds(theMilliSeconds)
         Do
             Application.DoEvents()
-            Thread.Sleep(10)
+            System.Threading.Thread.Sleep(10)
         Loop While DateTime.Now < theEnd
     End Sub
 
