@@ -378,22 +378,16 @@ Partial Public Class FormMain
 
     ''' <summary>
     ''' Fills LeftTime and RightTime, the distances in columns from theDale to the nearest point of
-    ''' theOthers on each side (to column 0 when none lies left, 0 when none lies right), and
-    ''' Width, their sum.
+    ''' theOthers on each side (0 on a side that has none), and Width, their sum.
     ''' </summary>
     Private Sub GetDaleWidth(ByRef theDale As struAudioDale, ByVal theOthers As ArrayList)
-        Dim theLeft As Double = 0
-        Dim theRight As Double = theDale.theTime
-        Dim hasRight As Boolean = False
+        theDale.LeftTime = 0
+        theDale.RightTime = 0
         For Each theOther As struAudioDale In theOthers
-            If theOther.theTime < theDale.theTime AndAlso theOther.theTime > theLeft Then theLeft = theOther.theTime
-            If theOther.theTime > theDale.theTime AndAlso (Not hasRight OrElse theOther.theTime < theRight) Then
-                theRight = theOther.theTime
-                hasRight = True
-            End If
+            Dim theDistance As Double = Math.Abs(theOther.theTime - theDale.theTime)
+            If theOther.theTime < theDale.theTime AndAlso (theDale.LeftTime = 0 OrElse theDistance < theDale.LeftTime) Then theDale.LeftTime = theDistance
+            If theOther.theTime > theDale.theTime AndAlso (theDale.RightTime = 0 OrElse theDistance < theDale.RightTime) Then theDale.RightTime = theDistance
         Next
-        theDale.LeftTime = theDale.theTime - theLeft
-        theDale.RightTime = theRight - theDale.theTime
         theDale.Width = theDale.LeftTime + theDale.RightTime
     End Sub
 

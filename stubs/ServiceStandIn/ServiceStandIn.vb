@@ -136,7 +136,7 @@ Public Class ServiceStandIn
         For i As Integer = 0 To Math.Max(1, CInt(Math.Floor(theSeconds))) - 1
             theWords.Append(",""startl" & (i * 100) & ".w" & (i + 1) & """")
         Next
-        Return "{""corpus_no"":""1"",""err_msg"":""success."",""sn"":""s1"",""result"":[""startl" & theEnd & """" & theWords.ToString & "],""end"":""startl" & theEnd
+        Return "{""corpus_no"":""1"",""err_msg"":""success."",""sn"":""s1"",result:[""startl" & theEnd & """" & theWords.ToString & "],""end"":""startl" & theEnd
     End Function
 
     Private Shared Function Field(ByVal theFields As Dictionary(Of String, String), ByVal theName As String) As String

@@ -1,0 +1,59 @@
+''' <summary>
+''' Job 10: btnTrans cuts the recording at its pauses, sends the pieces to the service and writes
+''' the timed words and the combined text; behind sign-in and credit.
+''' </summary>
+Public Class TranscribeTests
+    Private Const theMail As String = "reader@example.com"
+
+    ''' <summary>Waits, keeping the form alive, until the transcription step has ended.</summary>
+    Private Shared Sub WaitForText(ByVal theForm As PopTitleAutoPr3.FormMain)
+        Dim theEnd As DateTime = DateTime.Now.AddSeconds(180)
+        While CInt(FieldOf(theForm, "theTd_PiceToText_State")) = 1 AndAlso DateTime.Now < theEnd
+            Application.DoEvents()
+            System.Threading.Thread.Sleep(50)
+        End While
+    End Sub
+
+    Private Shared Function WordStarts(ByVal theFile As String) As List(Of Single)
+        Dim theLines = File.ReadAllLines(theFile)
+        Return Enumerable.Range(0, theLines.Length \ 3).Select(Function(i) CSng(theLines(i * 3))).ToList()
+    End Function
+
+    <Fact>
+    Public Sub SignedInWithCreditTheRecordingBecomesTimedWordsAndTheCombinedText()
+        Dim theService = NewService()
+        Dim theFolder = NewFolder()
+        OnUiThread(Sub()
+                       ForgetAccount()
+                       Using theDialogs As New DialogCatcher
+                           Dim theForm = Started(theService)
+                           theService.SetCredit(theMail, 5)
+                           SignIn(theMail, "secret")
+                           Dim theWav = MakeRecording(Path.Combine(theFolder, "talk.wav"), 100, "gte(mod(t,10),8)")
+                           theForm.tbxWav.Text = theWav
+                           theForm.tbxTextTras.Text = Path.Combine(theFolder, "talk.txt")
+                           File.WriteAllText(theForm.tbxTextTras.Text, "")
+
+                           Click(theForm, "btnTrans_Click")
+                           WaitForText(theForm)
+
+                           Assert.Empty(theDialogs.Messages)
+                           ' Three pieces; the first ends in the pause at 38 s.
+                           Assert.Equal(3, Directory.GetFiles(theFolder, "talk.wav_Time*_LINK.procestext").Length)
+                           Dim theSecondStart As Single = CSng(File.ReadAllText(theWav & "_Time1_LINK.txt"))
+                           Assert.InRange(theSecondStart, 37.5F, 40.5F)
+                           Dim theFirst = WordStarts(theWav & "_Time0_LINK.procestext")
+                           Dim theSecond = WordStarts(theWav & "_Time1_LINK.procestext")
+                           Assert.Equal(0, theFirst(0))
+                           Assert.Equal(theSecondStart, theSecond(0), 2)
+                           Assert.True(theSecond(0) >= theFirst.Last())
+                           Assert.StartsWith("w1w2w3", File.ReadAllText(theForm.tbxTextTras.Text))
+                           ' The busy check is free again, and each accepted piece was charged.
+                           Assert.Equal(2, CInt(FieldOf(theForm, "theTd_SplitAudioToPice_State")))
+                           Assert.Equal(2, CInt(FieldOf(theForm, "theTd_PiceToText_State")))
+                           Assert.Equal(5 - 3 * 0.225F, theService.GetCredit(theMail), 3)
+                       End Using
+                   End Sub)
+        theService.Stop()
+    End Sub
+End Class
