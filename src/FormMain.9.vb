@@ -173,14 +173,14 @@ Partial Public Class FormMain
 
     Private Sub btnTempleteTitleFile_Click(sender As Object, e As EventArgs) Handles btnTempleteTitleFile.Click
         Dim openFile_User As New OpenFileDialog
-        openFile_User.Filter = "*.txt(字幕文件模板文件)|*.txt|*.txt(KaraokeEditorProTemp模板文件)|*.txt"
+        openFile_User.Filter = "*.prSc(字幕文件模板文件)|*.prSc|*.edSc(KaraokeEditorProTemp模板文件)|*.edSc"
         ' A cancelled dialog leaves FileName empty. Neither branch then matches and the template
         ' path is kept, but saveProj still runs.
         openFile_User.ShowDialog()
-        If Microsoft.VisualBasic.Right(openFile_User.FileName, 5) = Mid("*.txt(字幕文件模板文件)|*.txt", 8, 5) Then
+        If Microsoft.VisualBasic.Right(openFile_User.FileName, 5) = ".prSc" Then
             rdbPrSc.Checked = True
             tbxTempleteTitleFile.Text = openFile_User.FileName
-        ElseIf Microsoft.VisualBasic.Right(openFile_User.FileName, 4) = Mid("*.txt(KaraokeEditorProTemp模板文件)|*.txt", 11, 4) Then
+        ElseIf Microsoft.VisualBasic.Right(openFile_User.FileName, 5) = ".edSc" Then
             rdbEdSc.Checked = True
             tbxTempleteTitleFile.Text = openFile_User.FileName
         End If
@@ -192,7 +192,7 @@ Partial Public Class FormMain
     Private Sub btnText2_Click(sender As Object, e As EventArgs) Handles btnText2.Click
         Try
             Dim openFile_User As New OpenFileDialog
-            openFile_User.Filter = "*.txt"
+            openFile_User.Filter = "*.txt|*.txt"
             openFile_User.ShowDialog()
             If openFile_User.FileName <> "" Then
                 resetProj()
@@ -202,7 +202,7 @@ Partial Public Class FormMain
                 If tbxTextHand.Enabled = False Then tbxTextHand.Enabled = True : tbxTextHand.Text = ""
 
                 tbxTextHand.Text = openFile_User.FileName
-                theFileName = Publics.getFileName_From_TotalPath(openFile_User.FileName, "\")
+                theFileName = IO.Path.GetFileName(openFile_User.FileName)
                 ' This drops the last four characters and assumes a dot plus three-letter
                 ' extension, for example song.txt becomes song.
                 theFileNameNoEx = Mid(theFileName, 1, theFileName.Length - 4)

@@ -81,7 +81,7 @@ Public Class ServiceStandIn
                 Return "true"
             Case "/CheckNewVersion.aspx"
                 Dim thePosted As Version = Nothing
-                If Version.TryParse(Field(theFields, "ver"), thePosted) AndAlso thePosted < theNewestVersion Then
+                If Version.TryParse(Field(theFields, "ver").Split("+"c)(0), thePosted) AndAlso thePosted < theNewestVersion Then
                     Return "1#Version " & theNewestVersion.ToString & "#" & Url & "/download#Version " & theNewestVersion.ToString & " can be had."
                 End If
                 Return "0"
