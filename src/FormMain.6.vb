@@ -124,8 +124,8 @@ Partial Public Class FormMain
                             ar_Mix_Purify(d) = Trim(Replace(ar_Mix_Purify(d), SpaceChr(k), " "))
                         Next
 
-                        ar_Mix_Purify(d) = Replace(ar_Mix_Purify(d), Chr(&HA0B0S), " ")
-                        ar_Mix_Purify(d) = Replace(ar_Mix_Purify(d), Chr(&HA0B1S), " ")
+                        ar_Mix_Purify(d) = Replace(ar_Mix_Purify(d), ChrW(&H201C), " ")
+                        ar_Mix_Purify(d) = Replace(ar_Mix_Purify(d), ChrW(&H201D), " ")
 
                         For k = 0 To SpaceChrForTextHand.Length - 1
                             ar_Mix_Purify(d) = Trim(Replace(ar_Mix_Purify(d), SpaceChrForTextHand(k), " "))
@@ -152,8 +152,8 @@ Partial Public Class FormMain
                         For k = 0 To SpaceChr.Length - 1
                             ar_Mix_Purify(d) = Trim(Replace(ar_Mix_Purify(d), SpaceChr(k), "、"))
                         Next
-                        ar_Mix_Purify(d) = Replace(ar_Mix_Purify(d), Chr(&HA0B0S), "、")
-                        ar_Mix_Purify(d) = Replace(ar_Mix_Purify(d), Chr(&HA0B1S), "、")
+                        ar_Mix_Purify(d) = Replace(ar_Mix_Purify(d), ChrW(&H201C), "、")
+                        ar_Mix_Purify(d) = Replace(ar_Mix_Purify(d), ChrW(&H201D), "、")
 
                         For k = 0 To SpaceChrForTextHand.Length - 1
                             ar_Mix_Purify(d) = Trim(Replace(ar_Mix_Purify(d), SpaceChrForTextHand(k), "、"))

@@ -1,0 +1,117 @@
+''' <summary>
+''' Jobs 11 and 12: the title files with their times, and the subtitle track built from them.
+''' </summary>
+Public Class TitleTests
+    Private Shared Function Times(ByVal theFile As String) As Single()
+        Return File.ReadAllLines(theFile).Take(2).Select(Function(l) CSng(l)).ToArray()
+    End Function
+
+    Private Shared Sub WriteTitle(ByVal theFolder As String, ByVal theIndex As Integer, ByVal theText As String, ByVal theStart As String, ByVal theEnd As String)
+        File.WriteAllText(Path.Combine(theFolder, theIndex & ".text"), "<字幕条目>" & theText & "</字幕条目>[Events]" & theText & "Dialogue: 6,0000:00:00.01,")
+        File.WriteAllLines(Path.Combine(theFolder, theIndex & ".tdTitle"), {theStart, theEnd})
+    End Sub
+
+    <Fact>
+    Public Sub ManualTitlesFromAHandTextGetTitleFilesAndTimesByTheirLength()
+        Dim theFolder = NewFolder()
+        Dim theText = Path.Combine(theFolder, "hand.txt")
+        File.WriteAllText(theText, "今天天气很好、我们去公园、好")
+        OnUiThread(Sub()
+                       Dim theForm = Started(Nothing)
+                       theForm.tbxTextHand.Text = theText
+                       theForm.tbxTempleteTitleFile.Text = Application.StartupPath & "\Title.text"
+                       theForm.tbxTitleFolder.Text = Path.Combine(theFolder, "titles")
+                       Directory.CreateDirectory(theForm.tbxTitleFolder.Text)
+                       Click(theForm, "btnCreateTitles_Click")
+                       Dim theTitles = theForm.tbxTitleFolder.Text
+                       Assert.Equal({"今天天气很好", "我们去公园", "好"}, Enumerable.Range(0, 3).Select(Function(i) PopTitleAutoPr3.fl_String.GetBetween(File.ReadAllText(Path.Combine(theTitles, i & ".text")), "<字幕条目>", "</字幕条目>")))
+                       ' Each title lasts its length / 3.666 s, with 0.1 s before it.
+                       Dim theFirst = Times(Path.Combine(theTitles, "0.tdTitle"))
+                       Assert.Equal(0.1F, theFirst(0), 3)
+                       Assert.Equal(0.1F + 6 / 3.666F, theFirst(1), 3)
+                       Dim theSecond = Times(Path.Combine(theTitles, "1.tdTitle"))
+                       Assert.Equal(0.2F + 6 / 3.666F, theSecond(0), 3)
+                       Assert.Equal(0.2F + 11 / 3.666F, theSecond(1), 3)
+                       Assert.True(File.Exists(Path.Combine(theTitles, "2.tdTitle")))
+                       Assert.Equal(2, CInt(FieldOf(theForm, "theTd_TextToTitle0_State")))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AutoTitlesCutTheWordsAtTheMaximumLengthAndBreakMarksAndStretchByTheExtension()
+        Dim theFolder = NewFolder()
+        Dim theWav = Path.Combine(theFolder, "voice.wav")
+        File.WriteAllText(theWav, "")
+        ' Word records as the transcription writes them: start, tab and word, end.
+        File.WriteAllLines(theWav & "_Time0_LINK.procestext", {"0", vbTab & "ab", "1", "1", vbTab & "cd", "2", "2", vbTab & "，", "2.5",
+                                                                "3", vbTab & "ef", "4", "4", vbTab & "gh", "5", "5", vbTab & "ij", "6", "6", vbTab & "kl", "7"})
+        OnUiThread(Sub()
+                       Dim theForm = Started(Nothing)
+                       theForm.tbxWav.Text = theWav
+                       theForm.cbxMode_Auto.Checked = True
+                       theForm.tbxMaxTitleLeng.Text = "4"
+                       theForm.tbxTitleExLong.Text = "0.5"
+                       theForm.tbxTempleteTitleFile.Text = Application.StartupPath & "\Title.text"
+                       theForm.tbxTitleFolder.Text = theFolder
+                       Click(theForm, "btnCreateTitles_Click")
+                       Dim theEnd As DateTime = DateTime.Now.AddSeconds(30)
+                       While CInt(FieldOf(theForm, "theTd_TextToTitle_State")) = 1 And DateTime.Now < theEnd
+                           Application.DoEvents()
+                       End While
+                       Assert.Equal(2, CInt(FieldOf(theForm, "theTd_TextToTitle_State")))
+                       Assert.Equal("abcd", PopTitleAutoPr3.fl_String.GetBetween(File.ReadAllText(Path.Combine(theFolder, "0.text")), "<字幕条目>", "</字幕条目>"))
+                       Assert.Equal("efgh", PopTitleAutoPr3.fl_String.GetBetween(File.ReadAllText(Path.Combine(theFolder, "1.text")), "<字幕条目>", "</字幕条目>"))
+                       ' 0.3 s longer, but never past the next line's start; the last line is simply longer.
+                       Assert.Equal({0.0F, 2.3F}, Times(Path.Combine(theFolder, "0.tdTitle")))
+                       Assert.Equal({3.0F, 5.3F}, Times(Path.Combine(theFolder, "1.tdTitle")))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheSrtTrackHasNumberedBlocksWithTheTimesOfTheTimeFiles()
+        Dim theFolder = NewFolder()
+        Dim theText = Path.Combine(theFolder, "hand.txt")
+        File.WriteAllText(theText, "")
+        WriteTitle(theFolder, 0, "Hello", "1.5", "3.25")
+        WriteTitle(theFolder, 1, "World", "65.2", "3725.5")
+        OnUiThread(Sub()
+                       Dim theForm = Started(Nothing)
+                       theForm.tbxTextHand.Text = theText
+                       theForm.tbxTitleFolder.Text = theFolder
+                       theForm.rdbPrSrt.Checked = True
+                       Click(theForm, "btnPutTitiles_Click")
+                       Assert.Equal("1" & vbCrLf & "00:00:01,500 --> 00:00:03,250" & vbCrLf & "Hello" & vbCrLf & vbCrLf &
+                                    "2" & vbCrLf & "00:01:05,200 --> 01:02:05,500" & vbCrLf & "World" & vbCrLf & vbCrLf,
+                                    File.ReadAllText(theText & ".Subtitles From Titles(Srt).srt").Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ThePrScTrackHasOneSegmentATitleWithItsFramesAtTheRate()
+        Dim theFolder = NewFolder()
+        Dim theText = Path.Combine(theFolder, "hand.txt")
+        File.WriteAllText(theText, "")
+        WriteTitle(theFolder, 0, "Hello", "1.5", "3.25")
+        WriteTitle(theFolder, 1, "World", "4", "6")
+        OnUiThread(Sub()
+                       Using theDialogs As New DialogCatcher
+                           Dim theForm = Started(Nothing)
+                           theForm.tbxTextHand.Text = theText
+                           theForm.tbxTitleFolder.Text = theFolder
+                           theForm.rdbPrSc.Checked = True
+                           theForm.tbxRate.Text = "25"
+                           theForm.tbxTempleteTitleFile.Text = Path.Combine(theFolder, "none.prSc")
+                           Click(theForm, "btnPutTitiles_Click")
+                           Assert.Equal({"The Templates File is not FOUND: "}, theDialogs.Messages)
+
+                           theForm.tbxTempleteTitleFile.Text = Application.StartupPath & "\Templetes\PopCaption.prSc"
+                           Click(theForm, "btnPutTitiles_Click")
+                           Dim theScript As String = File.ReadAllText(theText & ".Subtitles From Titles.prSc")
+                           Assert.Equal(2, theScript.Split({"<=Segment=>"}, StringSplitOptions.None).Length - 1)
+                           Assert.Contains("Dialogue: 6,38,Arial,140,0,81,0000,,", theScript)
+                           Assert.Contains("Dialogue: 6,100,Arial,140,0,150,0000,,", theScript)
+                           Assert.DoesNotContain("Audio File:", theScript)
+                       End Using
+                   End Sub)
+    End Sub
+End Class
