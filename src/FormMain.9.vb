@@ -78,10 +78,11 @@ Partial Public Class FormMain
                                 ' can touch any control without raising the cross-thread
                                 ' exception. It must be set before the thread starts.
                                 Control.CheckForIllegalCrossThreadCalls = False
-                                ' An existing Temp_Proj.txt marks the split as already done. The
-                                ' split is skipped and its state is set to 2 rather than left at
-                                ' 1, so the busy check does not block later runs.
-                                If Not File.Exists(Trim(tbxWav.Text) & "\Temp_Proj.txt") Then
+                                ' An existing <wav>_ISFINISHED.txt, which the split writes at its end,
+                                ' marks the split as already done. The split is skipped and its state
+                                ' is set to 2 rather than left at 1, so the busy check does not block
+                                ' later runs.
+                                If Not File.Exists(Trim(tbxWav.Text) & "_ISFINISHED.txt") Then
                                     theTd_SplitAudioToPice.Start()
                                     ' Join makes the UI thread wait until the split thread has
                                     ' ended. The split therefore runs synchronously, and
@@ -154,7 +155,7 @@ Partial Public Class FormMain
         Try
             ' The marker is deleted before the rerun so that btnTrans_Click does not skip the
             ' split. File.Delete on a missing file does not throw.
-            System.IO.File.Delete(Trim(tbxWav.Text) & "\Temp_Proj.txt")
+            System.IO.File.Delete(Trim(tbxWav.Text) & "_ISFINISHED.txt")
             Dim theUUID() As String
             ' Everything the last run wrote beside the audio (<wav>_Time…) is removed first.
             theUUID = Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*")

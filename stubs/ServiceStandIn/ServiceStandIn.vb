@@ -96,7 +96,7 @@ Public Class ServiceStandIn
                 If theFeedback.ContainsKey(theMail) Then Return "ry=R" & theFeedback(theMail)
                 Return "ry=N"
             Case "/php/baidu/baidu_pice_pictocn_3.php"
-                If GetCredit(theUser) <= 0 Or theFile Is Nothing Then Return "余额不足"
+                If GetCredit(theUser) < 1 Or theFile Is Nothing Then Return "余额不足"
                 Dim thePiece As String = IO.Path.GetTempFileName()
                 IO.File.WriteAllBytes(thePiece, theFile)
                 SyncLock thePieces

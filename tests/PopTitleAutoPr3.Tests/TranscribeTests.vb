@@ -56,4 +56,56 @@ Public Class TranscribeTests
                    End Sub)
         theService.Stop()
     End Sub
+    <Fact>
+    Public Sub WithoutSignInOrWithoutCreditNothingIsCut()
+        Dim theService = NewService()
+        Dim theFolder = NewFolder()
+        OnUiThread(Sub()
+                       ForgetAccount()
+                       Using theDialogs As New DialogCatcher
+                           Dim theForm = Started(theService)
+                           theForm.tbxWav.Text = MakeRecording(Path.Combine(theFolder, "talk.wav"), 5, "0")
+                           theForm.tbxTextTras.Text = Path.Combine(theFolder, "talk.txt")
+                           File.WriteAllText(theForm.tbxTextTras.Text, "")
+                           Click(theForm, "btnTrans_Click")
+                           SignIn(theMail, "secret")
+                           Click(theForm, "btnTrans_Click")
+                           Assert.Equal(2, theDialogs.Messages.Count)
+                           Assert.StartsWith("Click btnTrans", theDialogs.Messages(0))
+                           Assert.StartsWith("Your co-money in your account now is 0 ", theDialogs.Messages(1))
+                       End Using
+                   End Sub)
+        Assert.Empty(Directory.GetFiles(theFolder, "talk.wav_*"))
+        theService.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub WhenTheServiceRefusesAPieceTheNoCreditMessageEndsTheRun()
+        Dim theService = NewService()
+        Dim theFolder = NewFolder()
+        OnUiThread(Sub()
+                       ForgetAccount()
+                       Using theDialogs As New DialogCatcher
+                           Dim theForm = Started(theService)
+                           ' Enough for the first piece only: its charge takes the credit below 1.
+                           theService.SetCredit(theMail, 1)
+                           SignIn(theMail, "secret")
+                           Dim theWav = MakeRecording(Path.Combine(theFolder, "talk.wav"), 70, "gte(mod(t,10),8)")
+                           theForm.tbxWav.Text = theWav
+                           theForm.tbxTextTras.Text = Path.Combine(theFolder, "talk.txt")
+                           File.WriteAllText(theForm.tbxTextTras.Text, "")
+                           File.WriteAllText(theWav & "_Time7_LINK.procestext", "left from an earlier run")
+
+                           Click(theForm, "btnTransAgin_Click")
+                           WaitForText(theForm)
+
+                           Assert.False(File.Exists(theWav & "_Time7_LINK.procestext"))
+                           Assert.True(File.Exists(theWav & "_Time0_LINK.procestext"))
+                           Assert.False(File.Exists(theWav & "_Time1_LINK.procestext"))
+                           Assert.Equal({"You have no more point to convert, please buy more point to continue！"}, theDialogs.Messages)
+                           Assert.Equal(0.775F, theForm.theManey, 3)
+                       End Using
+                   End Sub)
+        theService.Stop()
+    End Sub
 End Class
