@@ -109,3 +109,39 @@ Public Class TranscribeTests
         theService.Stop()
     End Sub
 End Class
+
+''' <summary>
+''' Job 13: all steps in turn, from the recording to the subtitle file.
+''' </summary>
+Public Class AllStepsTests
+    <Fact>
+    Public Sub AllStepsTurnTheRecordingIntoASubtitleFile()
+        Dim theService = NewService()
+        Dim theFolder = NewFolder()
+        OnUiThread(Sub()
+                       ForgetAccount()
+                       Using theDialogs As New DialogCatcher
+                           Dim theForm = Started(theService)
+                           theService.SetCredit("all@example.com", 5)
+                           SignIn("all@example.com", "secret")
+                           Dim theWav = MakeRecording(Path.Combine(theFolder, "talk.wav"), 30, "gte(mod(t,10),8)")
+                           theForm.tbxWav.Text = theWav
+                           theForm.tbxTextTras.Text = Path.Combine(theFolder, "talk.txt")
+                           File.WriteAllText(theForm.tbxTextTras.Text, "")
+                           theForm.cbxMode_Auto.Checked = True
+                           theForm.tbxTempleteTitleFile.Text = Application.StartupPath & "\Title.text"
+                           theForm.tbxTitleFolder.Text = Path.Combine(theFolder, "titles")
+                           Directory.CreateDirectory(theForm.tbxTitleFolder.Text)
+                           theForm.rdbPrSrt.Checked = True
+
+                           Click(theForm, "btnTotalAI_Click")
+
+                           Assert.Empty(theDialogs.Messages)
+                           Dim theSrt As String = File.ReadAllText(theWav & ".Subtitles From Titles(Srt).srt")
+                           Assert.StartsWith("1" & Environment.NewLine & "00:00:00,000 --> 00:00:0", theSrt)
+                           Assert.Contains("w1w2w3", theSrt)
+                       End Using
+                   End Sub)
+        theService.Stop()
+    End Sub
+End Class
