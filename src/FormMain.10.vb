@@ -60,16 +60,14 @@ Partial Public Class FormMain
 
 
     ''' <summary>
-    ''' Same delete-then-rerun order as btnCreateAgin_Click, applied to the stamped-output folder.
+    ''' Same delete-then-rerun order as btnCreateAgin_Click, applied to the subtitle files the last
+    ''' track wrote beside the audio (auto mode) or the hand text.
     ''' </summary>
     Private Sub btnPutAgin_Click(sender As Object, e As EventArgs) Handles btnPutAgin.Click
         Try
             Dim allfiles() As String
-            If cbxUILanguage.Checked = True Then
-                allfiles = Directory.GetFiles(Trim(tbxWav.Text) & "\加水印未处理")
-            Else
-                allfiles = Directory.GetFiles(Trim(tbxWav.Text) & "\Add")
-            End If
+            Dim theOut As String = Trim(If(cbxMode_Auto.Checked, tbxWav.Text, tbxTextHand.Text))
+            allfiles = Directory.GetFiles(IO.Path.GetDirectoryName(theOut), IO.Path.GetFileName(theOut) & ".Subtitles From Titles*")
 
             For i As Integer = 0 To allfiles.Length - 1
                 File.Delete(allfiles(i))

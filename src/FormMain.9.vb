@@ -416,7 +416,7 @@ Partial Public Class FormMain
         End Try
 
     End Sub
-    Private Sub btnCreateTitlesAgin_Click(sender As Object, e As EventArgs)
+    Private Sub btnCreateTitlesAgin_Click(sender As Object, e As EventArgs) Handles btnCreateAgin.Click
         btnCreateTitles_Click(sender, e)
     End Sub
 

@@ -79,7 +79,10 @@ Public Class TitleTests
                        theForm.tbxTextHand.Text = theText
                        theForm.tbxTitleFolder.Text = theFolder
                        theForm.rdbPrSrt.Checked = True
-                       Click(theForm, "btnPutTitiles_Click")
+                       File.WriteAllText(theText & ".Subtitles From Titles.prSc", "from an earlier track")
+                       ' Again: the earlier track's files go first.
+                       Click(theForm, "btnPutAgin_Click")
+                       Assert.False(File.Exists(theText & ".Subtitles From Titles.prSc"))
                        Assert.Equal("1" & vbCrLf & "00:00:01,500 --> 00:00:03,250" & vbCrLf & "Hello" & vbCrLf & vbCrLf &
                                     "2" & vbCrLf & "00:01:05,200 --> 01:02:05,500" & vbCrLf & "World" & vbCrLf & vbCrLf,
                                     File.ReadAllText(theText & ".Subtitles From Titles(Srt).srt").Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
