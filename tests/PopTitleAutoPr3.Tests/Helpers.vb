@@ -91,6 +91,17 @@ Module Helpers
         Return theFile
     End Function
 
+    ''' <summary>
+    ''' Loads a made recording, talk.wav in theFolder, and an empty talk.txt for its recognised text,
+    ''' as btnTrans needs both.
+    ''' </summary>
+    Public Function LoadRecording(ByVal theForm As PopTitleAutoPr3.FormMain, ByVal theFolder As String, ByVal theSeconds As Integer, ByVal thePause As String) As String
+        theForm.tbxWav.Text = MakeRecording(Path.Combine(theFolder, "talk.wav"), theSeconds, thePause)
+        theForm.tbxTextTras.Text = Path.Combine(theFolder, "talk.txt")
+        File.WriteAllText(theForm.tbxTextTras.Text, "")
+        Return theForm.tbxWav.Text
+    End Function
+
     ''' <summary>Signs theMail in through the account form, as the user does.</summary>
     Public Sub SignIn(ByVal theMail As String, ByVal thePassword As String)
         Account().tbxUserMail.Text = theMail

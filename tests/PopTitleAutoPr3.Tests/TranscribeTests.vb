@@ -29,10 +29,7 @@ Public Class TranscribeTests
                            Dim theForm = Started(theService)
                            theService.SetCredit(theMail, 5)
                            SignIn(theMail, "secret")
-                           Dim theWav = MakeRecording(Path.Combine(theFolder, "talk.wav"), 100, "gte(mod(t,10),8)")
-                           theForm.tbxWav.Text = theWav
-                           theForm.tbxTextTras.Text = Path.Combine(theFolder, "talk.txt")
-                           File.WriteAllText(theForm.tbxTextTras.Text, "")
+                           Dim theWav = LoadRecording(theForm, theFolder, 100, "gte(mod(t,10),8)")
 
                            Click(theForm, "btnTrans_Click")
                            WaitForText(theForm)
@@ -64,9 +61,7 @@ Public Class TranscribeTests
                        ForgetAccount()
                        Using theDialogs As New DialogCatcher
                            Dim theForm = Started(theService)
-                           theForm.tbxWav.Text = MakeRecording(Path.Combine(theFolder, "talk.wav"), 5, "0")
-                           theForm.tbxTextTras.Text = Path.Combine(theFolder, "talk.txt")
-                           File.WriteAllText(theForm.tbxTextTras.Text, "")
+                           LoadRecording(theForm, theFolder, 5, "0")
                            Click(theForm, "btnTrans_Click")
                            SignIn(theMail, "secret")
                            Click(theForm, "btnTrans_Click")
@@ -90,10 +85,7 @@ Public Class TranscribeTests
                            ' Enough for the first piece only: its charge takes the credit below 1.
                            theService.SetCredit(theMail, 1)
                            SignIn(theMail, "secret")
-                           Dim theWav = MakeRecording(Path.Combine(theFolder, "talk.wav"), 70, "gte(mod(t,10),8)")
-                           theForm.tbxWav.Text = theWav
-                           theForm.tbxTextTras.Text = Path.Combine(theFolder, "talk.txt")
-                           File.WriteAllText(theForm.tbxTextTras.Text, "")
+                           Dim theWav = LoadRecording(theForm, theFolder, 70, "gte(mod(t,10),8)")
                            File.WriteAllText(theWav & "_Time7_LINK.procestext", "left from an earlier run")
 
                            Click(theForm, "btnTransAgin_Click")
@@ -124,10 +116,7 @@ Public Class AllStepsTests
                            Dim theForm = Started(theService)
                            theService.SetCredit("all@example.com", 5)
                            SignIn("all@example.com", "secret")
-                           Dim theWav = MakeRecording(Path.Combine(theFolder, "talk.wav"), 30, "gte(mod(t,10),8)")
-                           theForm.tbxWav.Text = theWav
-                           theForm.tbxTextTras.Text = Path.Combine(theFolder, "talk.txt")
-                           File.WriteAllText(theForm.tbxTextTras.Text, "")
+                           Dim theWav = LoadRecording(theForm, theFolder, 30, "gte(mod(t,10),8)")
                            theForm.cbxMode_Auto.Checked = True
                            theForm.tbxTempleteTitleFile.Text = Application.StartupPath & "\Title.text"
                            theForm.tbxTitleFolder.Text = Path.Combine(theFolder, "titles")
