@@ -363,7 +363,7 @@ Partial Public Class FormMain
 
     End Sub
 
-    Private Sub rdbPrSrt_Click(sender As Object, e As EventArgs) Handles rdbPrSrt.Click
+    Private Sub rdbPrSrt_Click(sender As Object, e As EventArgs) Handles rdbPrSrt.Click, VgSrtRadio.Click, HhSrtRadio.Click, FcSrtRadio.Click
         tbxProcessing.Text = ""
         theProcessStep = theDefStep
         saveProj()

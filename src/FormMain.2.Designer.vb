@@ -7,7 +7,7 @@ Partial Class FormMain
     Friend WithEvents tbxTextTras As System.Windows.Forms.TextBox
     Friend WithEvents btnPutAgin As System.Windows.Forms.Button
     Friend WithEvents Timer3 As System.Windows.Forms.Timer
-    Friend WithEvents tbxProcessing As System.Windows.Forms.TextBox
+    Friend WithEvents tbxProcessing As StepTextBox
     Friend WithEvents tbxTitleExLong As System.Windows.Forms.TextBox
     Friend WithEvents Label11 As System.Windows.Forms.Label
     Friend WithEvents Label12 As System.Windows.Forms.Label

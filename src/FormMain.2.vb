@@ -323,7 +323,7 @@ Partial Public Class FormMain
             End While
 
             '创建标记文件
-            IO.File.Create(tbxWav.Text + "_ISFINISHED.txt")
+            IO.File.Create(tbxWav.Text + "_ISFINISHED.txt").Close()
             ' ShowSplit keeps looping until this field equals 2, and the marker file is created
             ' just before it.
             theTd_SplitAudioToPice_State = 2

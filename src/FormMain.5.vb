@@ -226,26 +226,7 @@ Partial Public Class FormMain
                                 ' maximum.
                                 If wordLenght > 0 Then
 
-                                    Dim theWord As String = ""
-                                    Dim theLine As struWord = Nothing
-
-                                    For n = 0 To wordLineListTemp.Count - 1
-                                        Dim wordLine As struWord = wordLineListTemp.Item(n)
-
-                                        If n = 0 Then
-                                            theLine.StartTime = wordLine.StartTime
-                                        End If
-
-                                        theWord = theWord & wordLine.Word
-
-
-                                        If n = wordLineListTemp.Count - 1 Then
-                                            theLine.EndTime = wordLine.EndTime
-                                            theLine.Word = theWord
-                                        End If
-                                    Next
-
-                                    wordLineDic.Add(theLine)
+                                    wordLineDic.Add(joinWords(wordLineListTemp))
 
                                     wordLineListTemp.Clear()
                                     wordLenght = 0
@@ -259,10 +240,14 @@ Partial Public Class FormMain
                                 End If
                             End If
                         Else
+                            ' The end of the piece writes the line still buffered, as an
+                            ' overflow does.
+                            If wordLenght > 0 Then wordLineDic.Add(joinWords(wordLineListTemp))
                             Exit Do
                         End If
 
                     Loop
+                    sr.Close()
                 Next
 
                 For y = 0 To wordLineDic.Count - 1
@@ -343,5 +328,31 @@ Partial Public Class FormMain
 
         End Try
     End Sub
+
+    ''' <summary>
+    ''' One title line from the buffered words: the first one's start, their text, the last one's end.
+    ''' </summary>
+    Private Function joinWords(ByVal wordLineListTemp As ArrayList) As struWord
+        Dim theWord As String = ""
+        Dim theLine As struWord = Nothing
+
+        For n = 0 To wordLineListTemp.Count - 1
+            Dim wordLine As struWord = wordLineListTemp.Item(n)
+
+            If n = 0 Then
+                theLine.StartTime = wordLine.StartTime
+            End If
+
+            theWord = theWord & wordLine.Word
+
+
+            If n = wordLineListTemp.Count - 1 Then
+                theLine.EndTime = wordLine.EndTime
+                theLine.Word = theWord
+            End If
+        Next
+
+        Return theLine
+    End Function
 
 End Class

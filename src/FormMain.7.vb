@@ -18,7 +18,7 @@ Partial Public Class FormMain
         ' 3600 pixels. px is computed before this line, so it still uses 1800.
         price1 = theDur / 55 * 1800
         Directory.CreateDirectory(theImgCacheFolder)
-        executeCMD_getINFO(Application.StartupPath, "ffmpeg -i """ & theWavFile & """ -filter_complex showwavespic=s=" & price1 & "x" & lazyVideoPixsWidth & ":colors=Sandybrown:split_channels=1 -frames:v 1 -y """ & theImgCacheFolder & "\ImgCache.png""")
+        executeCMD_getINFO(Application.StartupPath, "ffmpeg -i """ & theWavFile & """ -filter_complex showwavespic=s=" & price1 & "x" & lazyVideoPixsWidth & ":colors=white:split_channels=1 -frames:v 1 -y """ & theImgCacheFolder & "\ImgCache.png""")
         fl_Time.WaitingSeconds(1)
         Dim theImg As Bitmap
         Try

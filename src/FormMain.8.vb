@@ -60,17 +60,18 @@ Partial Public Class FormMain
                 Dim theTitleStart As Single = theTd_Track_SrtFiles_Single.ReadLine()
 
                 Dim theTitleEnd As Single = theTd_Track_SrtFiles_Single.ReadLine()
+                theTd_Track_SrtFiles_Single.Close()
 
                 ' The outer condition ensures exactly one of the two assignments below runs,
                 ' so the path is set before it is used.
                 Dim theTd_Track_All_Result_Part_End As String
 
                 If rdbPrSc.Checked = True And Strings.Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc" Then
-                    theTd_Track_All_Result_Part_End = Trim(tbxTitleFolder.Text) & "\" & x & ".prSc"
+                    theTd_Track_All_Result_Part_End = Trim(tbxTitleFolder.Text) & "\" & x & ".text"
                 End If
 
                 If rdbEdSc.Checked = True And Strings.Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc" Then
-                    theTd_Track_All_Result_Part_End = Trim(tbxTitleFolder.Text) & "\" & x & ".edSc"
+                    theTd_Track_All_Result_Part_End = Trim(tbxTitleFolder.Text) & "\" & x & ".txt"
                 End If
 
 
@@ -102,7 +103,7 @@ Partial Public Class FormMain
 
 
                 If rdbPrSc.Checked = True And Strings.Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc" Then
-                    ' Drop the extension. For example, "D:\T\3.prSc" becomes "D:\T\3".
+                    ' Drop the extension. For example, "D:\T\3.text" becomes "D:\T\3".
                     theTextTextFileToReplace = Strings.Left(theTd_Track_All_Result_Part_End, theTd_Track_All_Result_Part_End.Length - 5)
                 ElseIf rdbEdSc.Checked = True And Strings.Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc" Then
                     theTextTextFileToReplace = Strings.Left(theTd_Track_All_Result_Part_End, theTd_Track_All_Result_Part_End.Length - 4)
@@ -227,6 +228,7 @@ Partial Public Class FormMain
                 Dim theTitleStart As Single = theTd_Track_SrtFiles_Single.ReadLine()
 
                 Dim theTitleEnd As Single = theTd_Track_SrtFiles_Single.ReadLine()
+                theTd_Track_SrtFiles_Single.Close()
 
                 'Anyway, just read it one by one.
                 Dim theTd_Track_All_New As String
@@ -235,6 +237,7 @@ Partial Public Class FormMain
                 theTd_Track_All_New = Trim(tbxTitleFolder.Text) & "\" & x & ".text"
                 Dim theTd_Toread As New StreamReader(theTd_Track_All_New)
                 Dim theTd_Tocontent As String = theTd_Toread.ReadToEnd
+                theTd_Toread.Close()
 
                 ' Keeps only the text between "[Events]" and the first dialogue entry.
                 theTd_Tocontent = fl_String.GetBetween(theTd_Tocontent, "[Events]", "Dialogue: 6,0000:00:00.01,")

@@ -203,85 +203,7 @@ Partial Public Class FormMain
                 If tbxTextHand.Enabled = False Then tbxTextHand.Enabled = True : tbxTextHand.Text = ""
 
                 tbxTextHand.Text = openFile_User.FileName
-                theFileName = IO.Path.GetFileName(openFile_User.FileName)
-                ' This drops the last four characters and assumes a dot plus three-letter
-                ' extension, for example song.txt becomes song.
-                theFileNameNoEx = Mid(theFileName, 1, theFileName.Length - 4)
-                theFilePath = Mid(openFile_User.FileName, 1, openFile_User.FileName.Length - theFileName.Length)
-
-
-                ' The folder is named without the extension. For example, C:\a\ and song.txt give
-                ' C:\a\song\Temp.
-                Dim theProjFolder As String = theFilePath & theFileNameNoEx & "\Temp"
-                Dim theProjFile As String = theFileNameNoEx
-                If Directory.Exists(theProjFolder) Then
-                    '判断是否存在样式1的目录结构
-                    Dim theBol1 As Boolean = False
-                    Dim theBol2 As Boolean = False
-                    ' The subfolder name follows the current interface language. A project created
-                    ' under the other language fails this check and is reported as incomplete.
-                    If cbxUILanguage.Checked = True Then
-                        If Directory.Exists(theProjFolder & "\中文本地化的音频文件") Then
-                            theBol1 = True
-                        End If
-                    Else
-                        If Directory.Exists(theProjFolder & "\LocalizedAudio") Then
-                            theBol1 = True
-                        End If
-                    End If
-
-
-                    '判断是否存在工程文件
-                    If File.Exists(theProjFolder & theFileName & ".txt") Then
-                        theBol2 = True
-                    End If
-
-                    ' A project opens only when both the localized audio folder and the project
-                    ' file exist. Otherwise the chosen file is cleared.
-                    If theBol1 = True And theBol2 = True Then
-
-                        openProj()
-                    Else
-                        tbxProcessing.Text = ""
-                        theProcessStep = "提交任务"
-                        tbxTextHand.Text = ""
-                        If cbxUILanguage.Checked = True Then
-                            MsgBox("检测到不完整的工程目录,请重新选择字幕文件!", , "提示")
-                        Else
-                            MsgBox("pls choose audio file or text file, compelete project file doesn't exist", , "提示")
-                        End If
-
-                    End If
-                Else
-                    '创建目录
-                    Directory.CreateDirectory(theProjFolder)
-                    If cbxUILanguage.Checked = True Then
-                        Directory.CreateDirectory(theProjFolder & "\中文本地化的音频文件")
-                        Directory.CreateDirectory(theProjFolder & "\TitleFiles")
-                    Else
-                        Directory.CreateDirectory(theProjFolder & "\LocalizedAudio")
-                        Directory.CreateDirectory(theProjFolder & "\TitleFiles")
-                    End If
-
-
-                    Dim tt As System.IO.StreamWriter
-                    '创建工程说明文件
-                    tt = System.IO.File.CreateText(theProjFolder & theFileName & ".txt")
-                    ' Disposing closes the writer at once, leaving an empty project file on disk.
-                    tt.Dispose()
-
-
-                    If cbxUILanguage.Checked = True Then
-                        tbxTitleFolder.Text = theProjFolder & "\中文本地化的音频文件"
-                    Else
-                        tbxTitleFolder.Text = theProjFolder & "\LocalizedAudio"
-                    End If
-
-                    tbxProcessing.Text = ""
-                    theProcessStep = "提交任务"
-                    saveProj()
-
-                End If
+                openOrNewProj(openFile_User.FileName, tbxTextHand)
             End If
             ' This runs on every path, including a cancelled dialog, so the step text is always
             ' reset.
@@ -291,6 +213,92 @@ Partial Public Class FormMain
 
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' The project of a chosen source file (theBox holds it): its folders and project file made
+    ''' beside it, or an existing one reopened; an incomplete one clears theBox.
+    ''' </summary>
+    Private Sub openOrNewProj(ByVal theFile As String, ByVal theBox As TextBox)
+        theFileName = IO.Path.GetFileName(theFile)
+        ' This drops the last four characters and assumes a dot plus three-letter
+        ' extension, for example song.txt becomes song.
+        theFileNameNoEx = Mid(theFileName, 1, theFileName.Length - 4)
+        theFilePath = Mid(theFile, 1, theFile.Length - theFileName.Length)
+
+
+        ' The folder is named without the extension. For example, C:\a\ and song.txt give
+        ' C:\a\song\Temp.
+        Dim theProjFolder As String = theFilePath & theFileNameNoEx & "\Temp"
+        Dim theProjFile As String = theFileNameNoEx
+        If Directory.Exists(theProjFolder) Then
+            '判断是否存在样式1的目录结构
+            Dim theBol1 As Boolean = False
+            Dim theBol2 As Boolean = False
+            ' The subfolder name follows the current interface language. A project created
+            ' under the other language fails this check and is reported as incomplete.
+            If cbxUILanguage.Checked = True Then
+                If Directory.Exists(theProjFolder & "\中文本地化的音频文件") Then
+                    theBol1 = True
+                End If
+            Else
+                If Directory.Exists(theProjFolder & "\LocalizedAudio") Then
+                    theBol1 = True
+                End If
+            End If
+
+
+            '判断是否存在工程文件
+            If File.Exists(theProjFolder & theFileName & ".txt") Then
+                theBol2 = True
+            End If
+
+            ' A project opens only when both the localized audio folder and the project
+            ' file exist. Otherwise the chosen file is cleared.
+            If theBol1 = True And theBol2 = True Then
+
+                openProj()
+            Else
+                tbxProcessing.Text = ""
+                theProcessStep = "提交任务"
+                theBox.Text = ""
+                If cbxUILanguage.Checked = True Then
+                    MsgBox("检测到不完整的工程目录,请重新选择字幕文件!", , "提示")
+                Else
+                    MsgBox("pls choose audio file or text file, compelete project file doesn't exist", , "提示")
+                End If
+
+            End If
+        Else
+            '创建目录
+            Directory.CreateDirectory(theProjFolder)
+            If cbxUILanguage.Checked = True Then
+                Directory.CreateDirectory(theProjFolder & "\中文本地化的音频文件")
+                Directory.CreateDirectory(theProjFolder & "\TitleFiles")
+            Else
+                Directory.CreateDirectory(theProjFolder & "\LocalizedAudio")
+                Directory.CreateDirectory(theProjFolder & "\TitleFiles")
+            End If
+
+
+            Dim tt As System.IO.StreamWriter
+            '创建工程说明文件
+            tt = System.IO.File.CreateText(theProjFolder & theFileName & ".txt")
+            ' Disposing closes the writer at once, leaving an empty project file on disk.
+            tt.Dispose()
+
+
+            If cbxUILanguage.Checked = True Then
+                tbxTitleFolder.Text = theProjFolder & "\中文本地化的音频文件"
+            Else
+                tbxTitleFolder.Text = theProjFolder & "\LocalizedAudio"
+            End If
+
+            tbxProcessing.Text = ""
+            theProcessStep = "提交任务"
+            saveProj()
+
+        End If
     End Sub
 #End Region
 

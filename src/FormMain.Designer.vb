@@ -22,7 +22,7 @@ Partial Class FormMain
     Friend WithEvents Label10 As Label
     Friend WithEvents cbxProjList As ComboBox
     Friend WithEvents Label19 As Label
-    Friend WithEvents pgbProcessing As ProgressBar
+    Friend WithEvents pgbProcessing As StepProgressBar
     Friend WithEvents btnTransAgin As Button
     Friend WithEvents tmrPickWin As Timer
     Friend WithEvents Label5 As Label
@@ -121,8 +121,8 @@ Partial Class FormMain
         Me.btnTotalAI = New System.Windows.Forms.Button()
         Me.Button1 = New System.Windows.Forms.Button()
         Me.btnOpenProjFolder = New System.Windows.Forms.Button()
-        Me.tbxProcessing = New System.Windows.Forms.TextBox()
-        Me.pgbProcessing = New System.Windows.Forms.ProgressBar()
+        Me.tbxProcessing = New StepTextBox()
+        Me.pgbProcessing = New StepProgressBar()
         Me.tmrUpdate = New System.Windows.Forms.Timer(Me.components)
         Me.tmrLogin = New System.Windows.Forms.Timer(Me.components)
         Me.tmrPickWin = New System.Windows.Forms.Timer(Me.components)

@@ -183,12 +183,22 @@ Partial Public Class FormMain
         Dim openFile_User As New OpenFileDialog
         openFile_User.Filter = "*.wav;*.mp3;*.m4a|*.wav;*.mp3;*.m4a|*.*|*.*"
         openFile_User.ShowDialog()
-        If openFile_User.FileName <> "" Then
-            tbxWav.Text = openFile_User.FileName
-        End If
-        tbxProcessing.Text = ""
-        theProcessStep = "提交任务"
-        saveProj()
+        Try
+            If openFile_User.FileName <> "" Then
+                resetProj()
+                cbxMode_Auto.Checked = True
+                tbxWav.Text = openFile_User.FileName
+                openOrNewProj(openFile_User.FileName, tbxWav)
+                ' The text file that the transcription writes, in the project folder, made empty
+                ' when missing so that btnTrans finds it.
+                If tbxWav.Text <> "" And tbxTextTras.Text = "" Then tbxTextTras.Text = theFilePath & theFileNameNoEx & "\Temp\" & theFileNameNoEx & ".txt"
+                If tbxWav.Text <> "" AndAlso Not IO.File.Exists(tbxTextTras.Text) Then IO.File.WriteAllText(tbxTextTras.Text, "")
+            End If
+            tbxProcessing.Text = ""
+            theProcessStep = "提交任务"
+            saveProj()
+        Catch ex As Exception
+        End Try
     End Sub
 
     Private Sub btnAccount_Click(sender As Object, e As EventArgs) Handles btnAccount.Click
@@ -262,17 +272,19 @@ Partial Public Class FormMain
 #Region "选取窗口"
     ''' <summary>
     ''' Outlines the top window under the mouse with a frame whose receiver catches the click. The
-    ''' program's own frames are passed over. user32 only: elsewhere nothing is outlined.
+    ''' program's own frames are passed over, and nothing is outlined once a window is caught. The
+    ''' frame is placed where its Bounds say, from its first Show on. user32 only: elsewhere
+    ''' nothing is outlined.
     ''' </summary>
     Private Sub showHoverWin(ByVal thePoint As Point)
         Try
             Dim theWin As Integer = GetAncestor(WindowFromPoint(thePoint), 2)
             Dim theProcessID As Integer
             GetWindowThreadProcessId(theWin, theProcessID)
-            If theWin = 0 Or theWin = theHandle Or theProcessID = Process.GetCurrentProcess().Id Then Exit Sub
+            If theWin = 0 Or theWin = theHandle Or theProcessID = Process.GetCurrentProcess().Id Or catchFormHandle > 0 Then Exit Sub
             theHandle = theWin
             theRec = WindowHelper.GetWinRec(theWin)
-            If theFS Is Nothing Then theFS = New frmPickWinRecShow() {New frmPickWinRecShow}
+            If theFS Is Nothing Then theFS = New frmPickWinRecShow() {New frmPickWinRecShow With {.StartPosition = FormStartPosition.Manual}}
             If theHandles Is Nothing Then theHandles = New ArrayList
             theHandles.Add(theWin)
             theRecs = theHandles.Count

@@ -3,8 +3,8 @@
 ''' </summary>
 Public Class AudioTests
     Private Shared ReadOnly theFolder As String = NewFolder()
-    ' 3 s tone, 2 s pause, 3 s tone.
-    Private Shared ReadOnly theWav As String = MakeRecording(Path.Combine(theFolder, "pause.wav"), 8, "between(t,3,5)")
+    ' A 0.3 s gap at 1 s, a 2 s pause from 3 s, tone to 8 s.
+    Private Shared ReadOnly theWav As String = MakeRecording(Path.Combine(theFolder, "pause.wav"), 8, "between(t,1,1.3)+between(t,3,5)")
 
     <Fact>
     Public Sub TheLengthIsReadBackAndAPieceIsCutToTheAskedLengthOrToTheEnd()
@@ -20,7 +20,7 @@ Public Class AudioTests
     End Sub
 
     <Fact>
-    Public Sub TheSplitTimeFallsInThePauseAndIsZeroWithoutAPicture()
+    Public Sub TheSplitTimeFallsInTheWidestPauseAndIsZeroWithoutAPicture()
         Dim theForm As New PopTitleAutoPr3.FormMain
         Dim theSplit As Single = CSng(CallMember(theForm, "getMaxSplitTime", theWav, "", Path.Combine(theFolder, "cache")))
         Assert.InRange(theSplit, 2.9F, 5.1F)

@@ -92,13 +92,11 @@ Module Helpers
     End Function
 
     ''' <summary>
-    ''' Loads a made recording, talk.wav in theFolder, and an empty talk.txt for its recognised text,
-    ''' as btnTrans needs both.
+    ''' Makes a recording, talk.wav in theFolder, and chooses it through the Audio file button.
     ''' </summary>
-    Public Function LoadRecording(ByVal theForm As PopTitleAutoPr3.FormMain, ByVal theFolder As String, ByVal theSeconds As Integer, ByVal thePause As String) As String
-        theForm.tbxWav.Text = MakeRecording(Path.Combine(theFolder, "talk.wav"), theSeconds, thePause)
-        theForm.tbxTextTras.Text = Path.Combine(theFolder, "talk.txt")
-        File.WriteAllText(theForm.tbxTextTras.Text, "")
+    Public Function LoadRecording(ByVal theForm As PopTitleAutoPr3.FormMain, ByVal theDialogs As DialogCatcher, ByVal theFolder As String, ByVal theSeconds As Integer, ByVal thePause As String) As String
+        theDialogs.FileToOpen = MakeRecording(Path.Combine(theFolder, "talk.wav"), theSeconds, thePause)
+        Click(theForm, "btnWav_Click")
         Return theForm.tbxWav.Text
     End Function
 

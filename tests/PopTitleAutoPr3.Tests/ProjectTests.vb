@@ -76,7 +76,7 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
-    Public Sub TheChosenAudioIsSavedIntoItsProjectWhichTheProjectButtonOpens()
+    Public Sub TheChosenAudioMakesItsAutoProjectAndChoosingItAgainReopensIt()
         Dim theFolder = NewFolder()
         Dim theWav = MakeRecording(Path.Combine(theFolder, "voice.wav"), 1, "0")
         OnUiThread(Sub()
@@ -86,9 +86,24 @@ Public Class ProjectTests
                            Assert.Equal({"Please load audio firstly"}, theDialogs.Messages)
                            Click(theForm, "btnWav_Click")
                            Assert.Equal(theWav, theForm.tbxWav.Text)
-                           Assert.Equal(theWav, ProjectOf(theWav)("tbxWav"))
+                           Assert.True(theForm.cbxMode_Auto.Checked)
+                           ' The text file that the transcription writes and the title folder, made and named.
+                           Assert.True(File.Exists(theForm.tbxTextTras.Text))
+                           Assert.Equal(Path.Combine(theFolder, "voice", "Temp", "LocalizedAudio"), theForm.tbxTitleFolder.Text.Replace("\", "/"))
+                           Assert.True(Directory.Exists(theForm.tbxTitleFolder.Text))
+                           Assert.Equal({theWav, theForm.tbxTextTras.Text}, {ProjectOf(theWav)("tbxWav"), ProjectOf(theWav)("tbxTextTras")})
                            theForm.rdbLangu_Ta.Checked = True
                            Assert.Equal("True", ProjectOf(theWav)("rdbLangu_Ta"))
+                           theForm.VgSrtRadio.PerformClick()
+                           Assert.Equal("True", ProjectOf(theWav)("VgSrtRadio"))
+                       End Using
+                   End Sub)
+        OnUiThread(Sub()
+                       Using theDialogs As New DialogCatcher With {.FileToOpen = theWav}
+                           Dim theForm = Started(Nothing)
+                           Click(theForm, "btnWav_Click")
+                           Assert.True(theForm.cbxMode_Auto.Checked And theForm.rdbLangu_Ta.Checked And theForm.VgSrtRadio.Checked)
+                           Assert.Empty(theDialogs.Messages)
                        End Using
                    End Sub)
     End Sub

@@ -37,33 +37,68 @@ Public Class TitleTests
                    End Sub)
     End Sub
 
+    ''' <summary>
+    ''' A recording's recognised words in theFolder, as the transcription writes them (start, tab and
+    ''' word, end), loaded in Auto mode with titles of at most four characters into theFolder.
+    ''' </summary>
+    Private Shared Function AutoForm(ByVal theFolder As String) As PopTitleAutoPr3.FormMain
+        Dim theWav = Path.Combine(theFolder, "voice.wav")
+        File.WriteAllText(theWav, "")
+        File.WriteAllLines(theWav & "_Time0_LINK.procestext", {"0", vbTab & "ab", "1", "1", vbTab & "cd", "2", "2", vbTab & "，", "2.5",
+                                                                "3", vbTab & "ef", "4", "4", vbTab & "gh", "5", "5", vbTab & "ij", "6", "6", vbTab & "kl", "7"})
+        Dim theForm = Started(Nothing)
+        theForm.tbxWav.Text = theWav
+        theForm.cbxMode_Auto.Checked = True
+        theForm.tbxMaxTitleLeng.Text = "4"
+        theForm.tbxTitleExLong.Text = "0.5"
+        theForm.tbxTempleteTitleFile.Text = Application.StartupPath & "\Title.text"
+        theForm.tbxTitleFolder.Text = theFolder
+        Return theForm
+    End Function
+
+    ''' <summary>Clicks theHandler and waits while the auto titles are made; their end state.</summary>
+    Private Shared Function AutoTitlesBy(ByVal theForm As PopTitleAutoPr3.FormMain, ByVal theHandler As String) As Integer
+        Click(theForm, theHandler)
+        Dim theEnd As DateTime = DateTime.Now.AddSeconds(30)
+        While CInt(FieldOf(theForm, "theTd_TextToTitle_State")) = 1 And DateTime.Now < theEnd
+            Application.DoEvents()
+        End While
+        Return CInt(FieldOf(theForm, "theTd_TextToTitle_State"))
+    End Function
+
+    Private Shared Function TitleText(ByVal theFile As String) As String
+        Return PopTitleAutoPr3.fl_String.GetBetween(File.ReadAllText(theFile), "<字幕条目>", "</字幕条目>")
+    End Function
+
     <Fact>
     Public Sub AutoTitlesCutTheWordsAtTheMaximumLengthAndBreakMarksAndStretchByTheExtension()
         Dim theFolder = NewFolder()
-        Dim theWav = Path.Combine(theFolder, "voice.wav")
-        File.WriteAllText(theWav, "")
-        ' Word records as the transcription writes them: start, tab and word, end.
-        File.WriteAllLines(theWav & "_Time0_LINK.procestext", {"0", vbTab & "ab", "1", "1", vbTab & "cd", "2", "2", vbTab & "，", "2.5",
-                                                                "3", vbTab & "ef", "4", "4", vbTab & "gh", "5", "5", vbTab & "ij", "6", "6", vbTab & "kl", "7"})
         OnUiThread(Sub()
-                       Dim theForm = Started(Nothing)
-                       theForm.tbxWav.Text = theWav
-                       theForm.cbxMode_Auto.Checked = True
-                       theForm.tbxMaxTitleLeng.Text = "4"
-                       theForm.tbxTitleExLong.Text = "0.5"
-                       theForm.tbxTempleteTitleFile.Text = Application.StartupPath & "\Title.text"
-                       theForm.tbxTitleFolder.Text = theFolder
-                       Click(theForm, "btnCreateTitles_Click")
-                       Dim theEnd As DateTime = DateTime.Now.AddSeconds(30)
-                       While CInt(FieldOf(theForm, "theTd_TextToTitle_State")) = 1 And DateTime.Now < theEnd
-                           Application.DoEvents()
-                       End While
-                       Assert.Equal(2, CInt(FieldOf(theForm, "theTd_TextToTitle_State")))
-                       Assert.Equal("abcd", PopTitleAutoPr3.fl_String.GetBetween(File.ReadAllText(Path.Combine(theFolder, "0.text")), "<字幕条目>", "</字幕条目>"))
-                       Assert.Equal("efgh", PopTitleAutoPr3.fl_String.GetBetween(File.ReadAllText(Path.Combine(theFolder, "1.text")), "<字幕条目>", "</字幕条目>"))
+                       Dim theForm = AutoForm(theFolder)
+                       Assert.Equal(2, AutoTitlesBy(theForm, "btnCreateTitles_Click"))
+                       ' Every word, the piece's last ones too.
+                       Assert.Equal({"abcd", "efgh", "ijkl"}, Enumerable.Range(0, 3).Select(Function(i) TitleText(Path.Combine(theFolder, i & ".text"))))
+                       Assert.False(File.Exists(Path.Combine(theFolder, "3.text")))
                        ' 0.3 s longer, but never past the next line's start; the last line is simply longer.
                        Assert.Equal({0.0F, 2.3F}, Times(Path.Combine(theFolder, "0.tdTitle")))
-                       Assert.Equal({3.0F, 5.3F}, Times(Path.Combine(theFolder, "1.tdTitle")))
+                       Assert.Equal({3.0F, 5.0F}, Times(Path.Combine(theFolder, "1.tdTitle")))
+                       Assert.Equal({5.0F, 7.3F}, Times(Path.Combine(theFolder, "2.tdTitle")))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TitlesAreMadeAgainIntoTheFolderOfAFinishedTrack()
+        Dim theFolder = NewFolder()
+        OnUiThread(Sub()
+                       Dim theForm = AutoForm(theFolder)
+                       Assert.Equal(2, AutoTitlesBy(theForm, "btnCreateTitles_Click"))
+                       theForm.rdbPrSrt.Checked = True
+                       Click(theForm, "btnPutTitiles_Click")
+                       Assert.True(File.Exists(theForm.tbxWav.Text & ".Subtitles From Titles(Srt).srt"))
+                       theForm.tbxMaxTitleLeng.Text = "8"
+                       Assert.Equal(2, AutoTitlesBy(theForm, "btnCreateTitlesAgin_Click"))
+                       Assert.Equal("abcd", TitleText(Path.Combine(theFolder, "0.text")))
+                       Assert.Equal("efghijkl", TitleText(Path.Combine(theFolder, "1.text")))
                    End Sub)
     End Sub
 
@@ -111,10 +146,34 @@ Public Class TitleTests
                            Click(theForm, "btnPutTitiles_Click")
                            Dim theScript As String = File.ReadAllText(theText & ".Subtitles From Titles.prSc")
                            Assert.Equal(2, theScript.Split({"<=Segment=>"}, StringSplitOptions.None).Length - 1)
+                           ' Each segment names the title file it shows.
+                           For Each theSegment As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(theScript, "<=Segment=>(.*?)\[Events\]")
+                               Assert.True(File.Exists(theSegment.Groups(1).Value), theSegment.Groups(1).Value)
+                           Next
                            Assert.Contains("Dialogue: 6,38,Arial,140,0,81,0000,,", theScript)
                            Assert.Contains("Dialogue: 6,100,Arial,140,0,150,0000,,", theScript)
                            Assert.DoesNotContain("Audio File:", theScript)
                        End Using
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnSrtOfTitlesMadeWithTheShippedPrScTemplateCarriesEachTitlesText()
+        Dim theFolder = NewFolder()
+        Dim theText = Path.Combine(theFolder, "hand.txt")
+        File.WriteAllText(theText, "今天天气很好、我们去公园")
+        OnUiThread(Sub()
+                       Dim theForm = Started(Nothing)
+                       theForm.tbxTextHand.Text = theText
+                       theForm.tbxTempleteTitleFile.Text = Application.StartupPath & "\Templetes\PopCaption.prSc"
+                       theForm.tbxTitleFolder.Text = theFolder
+                       Click(theForm, "btnCreateTitles_Click")
+                       theForm.rdbPrSrt.Checked = True
+                       Click(theForm, "btnPutTitiles_Click")
+                       Dim theSrt As String = File.ReadAllText(theText & ".Subtitles From Titles(Srt).srt")
+                       For Each theTitle In {"今天天气很好", "我们去公园"}
+                           Assert.Contains(Environment.NewLine & theTitle & Environment.NewLine & Environment.NewLine, theSrt)
+                       Next
                    End Sub)
     End Sub
 End Class

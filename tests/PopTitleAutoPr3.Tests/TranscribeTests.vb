@@ -19,40 +19,62 @@ Public Class TranscribeTests
         Return Enumerable.Range(0, theLines.Length \ 3).Select(Function(i) CSng(theLines(i * 3))).ToList()
     End Function
 
-    <Fact>
-    Public Sub SignedInWithCreditTheRecordingBecomesTimedWordsAndTheCombinedText()
+    ''' <summary>
+    ''' Signed in with 5 credit, chooses a made recording of theSeconds (silent where thePause is 1),
+    ''' transcribes it, and hands the form, the recording and the service to theChecks.
+    ''' </summary>
+    Private Shared Sub Transcribed(ByVal theSeconds As Integer, ByVal thePause As String, ByVal theChecks As Action(Of PopTitleAutoPr3.FormMain, String, ServiceStandIn.ServiceStandIn))
         Dim theService = NewService()
-        Dim theFolder = NewFolder()
         OnUiThread(Sub()
                        ForgetAccount()
                        Using theDialogs As New DialogCatcher
                            Dim theForm = Started(theService)
                            theService.SetCredit(theMail, 5)
                            SignIn(theMail, "secret")
-                           Dim theWav = LoadRecording(theForm, theFolder, 100, "gte(mod(t,10),8)")
+                           Dim theWav = LoadRecording(theForm, theDialogs, NewFolder(), theSeconds, thePause)
 
                            Click(theForm, "btnTrans_Click")
                            WaitForText(theForm)
 
                            Assert.Empty(theDialogs.Messages)
-                           ' Three pieces; the first ends in the pause at 38 s.
-                           Assert.Equal(3, Directory.GetFiles(theFolder, "talk.wav_Time*_LINK.procestext").Length)
-                           Dim theSecondStart As Single = CSng(File.ReadAllText(theWav & "_Time1_LINK.txt"))
-                           Assert.InRange(theSecondStart, 37.5F, 40.5F)
-                           Dim theFirst = WordStarts(theWav & "_Time0_LINK.procestext")
-                           Dim theSecond = WordStarts(theWav & "_Time1_LINK.procestext")
-                           Assert.Equal(0, theFirst(0))
-                           Assert.Equal(theSecondStart, theSecond(0), 2)
-                           Assert.True(theSecond(0) >= theFirst.Last())
-                           Assert.StartsWith("w1w2w3", File.ReadAllText(theForm.tbxTextTras.Text))
-                           ' The busy check is free again, and each accepted piece was charged.
+                           ' The busy check is free again.
                            Assert.Equal(2, CInt(FieldOf(theForm, "theTd_SplitAudioToPice_State")))
                            Assert.Equal(2, CInt(FieldOf(theForm, "theTd_PiceToText_State")))
-                           Assert.Equal(5 - 3 * 0.225F, theService.GetCredit(theMail), 3)
+                           Assert.StartsWith("w1w2w3", File.ReadAllText(theForm.tbxTextTras.Text))
+                           theChecks(theForm, theWav, theService)
                        End Using
                    End Sub)
         theService.Stop()
     End Sub
+
+    <Fact>
+    Public Sub SignedInWithCreditTheRecordingBecomesTimedWordsAndTheCombinedText()
+        Transcribed(100, "gte(mod(t,10),8)",
+                    Sub(theForm, theWav, theService)
+                        ' Three pieces; the first ends in the pause at 38 s.
+                        Assert.Equal(3, Directory.GetFiles(Path.GetDirectoryName(theWav), "talk.wav_Time*_LINK.procestext").Length)
+                        Dim theSecondStart As Single = CSng(File.ReadAllText(theWav & "_Time1_LINK.txt"))
+                        Assert.InRange(theSecondStart, 37.5F, 40.5F)
+                        Dim theFirst = WordStarts(theWav & "_Time0_LINK.procestext")
+                        Dim theSecond = WordStarts(theWav & "_Time1_LINK.procestext")
+                        Assert.Equal(0, theFirst(0))
+                        Assert.Equal(theSecondStart, theSecond(0), 2)
+                        Assert.True(theSecond(0) >= theFirst.Last())
+                        ' Each accepted piece was charged.
+                        Assert.Equal(5 - 3 * 0.225F, theService.GetCredit(theMail), 3)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ARecordingWithNoPauseInTheFirstProbeIsStillCutAndSent()
+        ' Sound throughout the first probe, 36.7 s to 55 s.
+        Transcribed(100, "between(t,20,21)+between(t,70,72)",
+                    Sub(theForm, theWav, theService)
+                        Assert.True(File.Exists(theWav & "_ISFINISHED.txt"))
+                        Assert.True(Directory.GetFiles(Path.GetDirectoryName(theWav), "talk.wav_Time*_LINK.procestext").Length >= 2)
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub WithoutSignInOrWithoutCreditNothingIsCut()
         Dim theService = NewService()
@@ -61,7 +83,7 @@ Public Class TranscribeTests
                        ForgetAccount()
                        Using theDialogs As New DialogCatcher
                            Dim theForm = Started(theService)
-                           LoadRecording(theForm, theFolder, 5, "0")
+                           LoadRecording(theForm, theDialogs, theFolder, 5, "0")
                            Click(theForm, "btnTrans_Click")
                            SignIn(theMail, "secret")
                            Click(theForm, "btnTrans_Click")
@@ -85,7 +107,7 @@ Public Class TranscribeTests
                            ' Enough for the first piece only: its charge takes the credit below 1.
                            theService.SetCredit(theMail, 1)
                            SignIn(theMail, "secret")
-                           Dim theWav = LoadRecording(theForm, theFolder, 70, "gte(mod(t,10),8)")
+                           Dim theWav = LoadRecording(theForm, theDialogs, theFolder, 70, "gte(mod(t,10),8)")
                            File.WriteAllText(theWav & "_Time7_LINK.procestext", "left from an earlier run")
 
                            Click(theForm, "btnTransAgin_Click")
@@ -116,12 +138,10 @@ Public Class AllStepsTests
                            Dim theForm = Started(theService)
                            theService.SetCredit("all@example.com", 5)
                            SignIn("all@example.com", "secret")
-                           Dim theWav = LoadRecording(theForm, theFolder, 30, "gte(mod(t,10),8)")
-                           theForm.cbxMode_Auto.Checked = True
-                           theForm.tbxTempleteTitleFile.Text = Application.StartupPath & "\Title.text"
-                           theForm.tbxTitleFolder.Text = Path.Combine(theFolder, "titles")
-                           Directory.CreateDirectory(theForm.tbxTitleFolder.Text)
-                           theForm.rdbPrSrt.Checked = True
+                           Dim theWav = LoadRecording(theForm, theDialogs, theFolder, 30, "gte(mod(t,10),8)")
+                           theDialogs.FileToOpen = Application.StartupPath & "\Templetes\PopCaption.prSc"
+                           Click(theForm, "btnTempleteTitleFile_Click")
+                           theForm.rdbPrSrt.PerformClick()
 
                            Click(theForm, "btnTotalAI_Click")
 
