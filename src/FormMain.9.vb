@@ -217,9 +217,10 @@ Partial Public Class FormMain
 
     ''' <summary>
     ''' The project of a chosen source file (theBox holds it): its folders and project file made
-    ''' beside it, or an existing one reopened; an incomplete one clears theBox.
+    ''' beside it, or an existing one reopened; an incomplete one clears theBox. Returns the project
+    ''' folder.
     ''' </summary>
-    Private Sub openOrNewProj(ByVal theFile As String, ByVal theBox As TextBox)
+    Private Function openOrNewProj(ByVal theFile As String, ByVal theBox As TextBox) As String
         theFileName = IO.Path.GetFileName(theFile)
         ' This drops the last four characters and assumes a dot plus three-letter
         ' extension, for example song.txt becomes song.
@@ -299,7 +300,8 @@ Partial Public Class FormMain
             saveProj()
 
         End If
-    End Sub
+        Return theProjFolder
+    End Function
 #End Region
 
 #Region "第三层方案设置"

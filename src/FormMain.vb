@@ -188,11 +188,13 @@ Partial Public Class FormMain
                 resetProj()
                 cbxMode_Auto.Checked = True
                 tbxWav.Text = openFile_User.FileName
-                openOrNewProj(openFile_User.FileName, tbxWav)
+                Dim theProjFolder As String = openOrNewProj(openFile_User.FileName, tbxWav)
                 ' The text file that the transcription writes, in the project folder, made empty
                 ' when missing so that btnTrans finds it.
-                If tbxWav.Text <> "" And tbxTextTras.Text = "" Then tbxTextTras.Text = theFilePath & theFileNameNoEx & "\Temp\" & theFileNameNoEx & ".txt"
-                If tbxWav.Text <> "" AndAlso Not IO.File.Exists(tbxTextTras.Text) Then IO.File.WriteAllText(tbxTextTras.Text, "")
+                If tbxWav.Text <> "" Then
+                    If tbxTextTras.Text = "" Then tbxTextTras.Text = theProjFolder & "\" & theFileNameNoEx & ".txt"
+                    If Not IO.File.Exists(tbxTextTras.Text) Then IO.File.WriteAllText(tbxTextTras.Text, "")
+                End If
             End If
             tbxProcessing.Text = ""
             theProcessStep = "提交任务"
@@ -317,7 +319,8 @@ Partial Public Class FormMain
         PiceToText2()
     End Sub
 
-    ' The UI thread is held in Join while these run, so they call their loops directly.
+    ' The loops set only the step's progress bar and text, which hand a set made on another thread
+    ' to the form's thread (StepProgress.vb), so they call them directly.
     Private Sub InvokeShowSplit()
         ShowSplit()
     End Sub
