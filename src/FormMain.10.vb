@@ -33,7 +33,7 @@ Partial Public Class FormMain
     ''' <summary>
     ''' Clears the output folder before regenerating so no earlier output is left beside the new
     ''' files. GetFiles is not recursive, so subfolders stay. If the folder is missing, GetFiles
-    ''' throws, and the empty Catch skips the rebuild without a message.
+    ''' throws, and the rebuild is skipped with a message.
     ''' </summary>
     Private Sub btnCreateAgin_Click(sender As Object, e As EventArgs)
         Try
@@ -52,7 +52,11 @@ Partial Public Class FormMain
             Next
             btnCreateTitles_Click(sender, e)
         Catch ex As Exception
-
+            If cbxUILanguage.Checked = True Then
+                MsgBox("重新生成失败：" & ex.Message, , "提示")
+            Else
+                MsgBox("Create again failed: " & ex.Message, , "提示")
+            End If
         End Try
 
 
@@ -74,7 +78,11 @@ Partial Public Class FormMain
             Next
             btnPutTitiles_Click(sender, e)
         Catch ex As Exception
-
+            If cbxUILanguage.Checked = True Then
+                MsgBox("重新生成失败：" & ex.Message, , "提示")
+            Else
+                MsgBox("Create again failed: " & ex.Message, , "提示")
+            End If
         End Try
     End Sub
 
@@ -149,7 +157,7 @@ Partial Public Class FormMain
 
     Private Sub Button3_Click_1(sender As Object, e As EventArgs)
         Try
-            Process.Start(Trim(tbxWav.Text) & "\Add")
+            Process.Start(Trim(tbxWav.Text) & If(cbxUILanguage.Checked, "\加水印未处理", "\Add"))
         Catch ex As Exception
             If cbxUILanguage.Checked = True Then
                 MsgBox("请先设置标题文件目录。", vbOKOnly, theTipInfo)

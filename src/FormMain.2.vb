@@ -191,8 +191,8 @@ Partial Public Class FormMain
 #Region "处理过程"
     Private Sub SplitAudioToPice2()
 
-        ' Any exception ends the run silently, and then neither the marker file nor state 2 is
-        ' set.
+        ' Any exception ends the run with a message and state 0, which stops ShowSplit and frees
+        ' the busy check; neither the marker file nor state 2 is set.
         Try
 
             ' The count is raised and saved first, so the current run counts toward the limit of
@@ -266,7 +266,7 @@ Partial Public Class FormMain
 
                     Dim longestTime As Single = getMaxSplitTime(tbxWav.Text + "_Time" + theNum.ToString + "_.m4a", Application.StartupPath + "\waste.m4a", tbxWav.Text + "_Time")
 
-                    ' The delete is retried with no pause and no limit, so the loop ends only once
+                    ' The delete is retried every 0.1 s with no limit, so the loop ends only once
                     ' the probe file can be deleted.
                     Dim tryCount = False
                     While tryCount = False
@@ -274,6 +274,7 @@ Partial Public Class FormMain
                             File.Delete(tbxWav.Text + "_Time" + theNum.ToString + "_.m4a") '需要删除临时文件，不然标记一多就看不过来了
                             tryCount = True
                         Catch ex As Exception
+                            fl_Time.Waiting(1)
                         End Try
                     End While
 
@@ -301,6 +302,7 @@ Partial Public Class FormMain
                         sw.Write(hasSplit)
                         sw.Close()
                     Catch ex As Exception
+                        Throw
                     End Try
                 End If
 
@@ -357,6 +359,12 @@ Partial Public Class FormMain
                 End If
             End If
         Catch ex As Exception
+            theTd_SplitAudioToPice_State = 0
+            If (cbxUILanguage.Checked = True) Then
+                MsgBox("音频分割失败：" & ex.Message, , "提示")
+            Else
+                MsgBox("Audio split failed: " & ex.Message, , "提示")
+            End If
         End Try
 
     End Sub
@@ -366,9 +374,9 @@ Partial Public Class FormMain
 #Region "显示处理进度"
     Private Function ShowSplit()
 
-        ' This is not real progress: the bar climbs to 100, drops to 50 and repeats until the
-        ' split state becomes 2.
-        While Not theTd_SplitAudioToPice_State = 2 '在标记文件出现前一直假动作
+        ' This is not real progress: the bar climbs to 100, drops to 50 and repeats while the
+        ' split runs (state 1).
+        While theTd_SplitAudioToPice_State = 1 '在标记文件出现前一直假动作
             If pgbProcessing.Value < 100 Then
                 pgbProcessing.Value += 1  '看起来在动的进度条
             Else

@@ -44,10 +44,9 @@ Partial Public Class FormMain
             ' The duration of the cut file is measured rather than assumed to be 55 s.
             theSplitDuration = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath + ResourceStrings.StringDecoder.KX0HrYNeb(2520), tbxWav.Text & "_杞\" & aCount & ResourceStrings.StringDecoder.KX0HrYNeb(4486))
             flag_BEST_changeems = preCheckTime
-            ' The image width is scaled to the measured duration of the window so that each column
-            ' stays at TimeScale seconds. Example: a 27.5 s final window with preCheckTime at 1800
-            ' gives 900 columns.
-            preCheckTime = flag_BEST_changeems * (theSplitDuration / 55)
+            ' The image width is the measured duration of the window in TimeScale columns, so each
+            ' column stays at TimeScale seconds. Example: a 27.5 s final window gives 900 columns.
+            preCheckTime = theSplitDuration / TimeScale
             Dim cmdParameter As String
             Dim thePreCheckImage As Bitmap
             Dim newSize As Rectangle
@@ -73,6 +72,7 @@ Partial Public Class FormMain
             ' This cut-out is a separate 32-bit ARGB bitmap. The marks drawn on it later do not
             ' touch the loaded image, and SetPixel works on this format.
             thePreCheckImageCloned = thePreCheckImage.Clone(newSize, PixelFormat.Format32bppArgb)
+            thePreCheckImage.Dispose()
             DaleBotPoints = New ArrayList
             DaleTopPoints = New ArrayList
             TopLeftFinished = False
@@ -147,6 +147,9 @@ Partial Public Class FormMain
             ' edge undecided counts as Finished. These points are appended after the column scan,
             ' so both lists end with edge-column entries out of column order.
             For kHeight = 0 To thePreCheckImageCloned.Height - 1
+                ' The row's right-edge check below leaves these set, so each row starts clear.
+                TopRightFinished = False
+                TopRightNoDale = False
                 If kHeight = 0 AndAlso thePreCheckImageCloned.GetPixel(0, kHeight).R = 255 Then
                     insertDaleTopP.theTime = 0
                     insertDaleTopP.Height = kHeight
@@ -351,6 +354,7 @@ Partial Public Class FormMain
                 ' The score set here drives the descending sort below and the later cutoff.
                 Call CalDaleSplitAmount(DaleBotPointsA(kSplit), DaleTopPoints, thePreCheckImageCloned)
             Next
+            thePreCheckImageCloned.Dispose()
             '切位点可信度排序
 
             While True
@@ -484,7 +488,7 @@ Partial Public Class FormMain
                     End If
                 Next
                 If NeedChk Then
-                    ' The flagged short piece is searched for at one, two or three entries back.
+                    ' The flagged short piece is searched for up to ten entries back.
                     ' Its length is added to this piece and it is zeroed so that it is not written
                     ' on its own.
                     If CanSplit Then
@@ -500,31 +504,31 @@ Partial Public Class FormMain
                             DaleBotPointsDESC(splitI).thePiceLong = DaleBotPointsDESC(splitI).theTime - DaleBotPointsDESC(splitI - 3).theTime + DaleBotPointsDESC(splitI - 3).thePiceLong
                             DaleBotPointsDESC(splitI - 3).thePiceLong = 0
                             CanSplit = False
-                        ElseIf DaleBotPointsDESC(splitI - 4).thePiceLong = -1 Then
+                        ElseIf DaleBotPointsDESC(splitI - 4).thePiceLongTooShort Then
                             DaleBotPointsDESC(splitI).thePiceLong = DaleBotPointsDESC(splitI).theTime - DaleBotPointsDESC(splitI - 4).theTime + DaleBotPointsDESC(splitI - 4).thePiceLong
                             DaleBotPointsDESC(splitI - 4).thePiceLong = 0
                             CanSplit = False
-                        ElseIf DaleBotPointsDESC(splitI - 5).thePiceLong = -1 Then
+                        ElseIf DaleBotPointsDESC(splitI - 5).thePiceLongTooShort Then
                             DaleBotPointsDESC(splitI).thePiceLong = DaleBotPointsDESC(splitI).theTime - DaleBotPointsDESC(splitI - 5).theTime + DaleBotPointsDESC(splitI - 5).thePiceLong
                             DaleBotPointsDESC(splitI - 5).thePiceLong = 0
                             CanSplit = False
-                        ElseIf DaleBotPointsDESC(splitI - 6).thePiceLong = -1 Then
+                        ElseIf DaleBotPointsDESC(splitI - 6).thePiceLongTooShort Then
                             DaleBotPointsDESC(splitI).thePiceLong = DaleBotPointsDESC(splitI).theTime - DaleBotPointsDESC(splitI - 6).theTime + DaleBotPointsDESC(splitI - 6).thePiceLong
                             DaleBotPointsDESC(splitI - 6).thePiceLong = 0
                             CanSplit = False
-                        ElseIf DaleBotPointsDESC(splitI - 7).thePiceLong = -1 Then
+                        ElseIf DaleBotPointsDESC(splitI - 7).thePiceLongTooShort Then
                             DaleBotPointsDESC(splitI).thePiceLong = DaleBotPointsDESC(splitI).theTime - DaleBotPointsDESC(splitI - 7).theTime + DaleBotPointsDESC(splitI - 7).thePiceLong
                             DaleBotPointsDESC(splitI - 7).thePiceLong = 0
                             CanSplit = False
-                        ElseIf DaleBotPointsDESC(splitI - 8).thePiceLong = -1 Then
+                        ElseIf DaleBotPointsDESC(splitI - 8).thePiceLongTooShort Then
                             DaleBotPointsDESC(splitI).thePiceLong = DaleBotPointsDESC(splitI).theTime - DaleBotPointsDESC(splitI - 8).theTime + DaleBotPointsDESC(splitI - 8).thePiceLong
                             DaleBotPointsDESC(splitI - 8).thePiceLong = 0
                             CanSplit = False
-                        ElseIf DaleBotPointsDESC(splitI - 9).thePiceLong = -1 Then
+                        ElseIf DaleBotPointsDESC(splitI - 9).thePiceLongTooShort Then
                             DaleBotPointsDESC(splitI).thePiceLong = DaleBotPointsDESC(splitI).theTime - DaleBotPointsDESC(splitI - 9).theTime + DaleBotPointsDESC(splitI - 9).thePiceLong
                             DaleBotPointsDESC(splitI - 9).thePiceLong = 0
                             CanSplit = False
-                        ElseIf DaleBotPointsDESC(splitI - 10).thePiceLong = -1 Then
+                        ElseIf DaleBotPointsDESC(splitI - 10).thePiceLongTooShort Then
                             DaleBotPointsDESC(splitI).thePiceLong = DaleBotPointsDESC(splitI).theTime - DaleBotPointsDESC(splitI - 10).theTime + DaleBotPointsDESC(splitI - 10).thePiceLong
                             DaleBotPointsDESC(splitI - 10).thePiceLong = 0
                             CanSplit = False
@@ -595,10 +599,13 @@ Partial Public Class FormMain
                 If EORend Then
                     endOfPrecheckAuidoTime = DaleBotPointsDESC(DaleBotPointsDESC.Length - 1).theTimeReal
                 Else
-                    ' If fewer than four cut points were kept, this index is negative and throws.
-                    ' The empty Catch then leaves startTime and aCount unchanged, so the next pass
-                    ' processes the same window again.
-                    endOfPrecheckAuidoTime = DaleBotPointsDESC(DaleBotPointsDESC.Length - 4).theTimeReal
+                    ' With fewer than four cut points kept, no piece ends in this window, and the
+                    ' whole window is taken.
+                    If DaleBotPointsDESC.Length < 4 Then
+                        endOfPrecheckAuidoTime = startTime + theSplitDuration
+                    Else
+                        endOfPrecheckAuidoTime = DaleBotPointsDESC(DaleBotPointsDESC.Length - 4).theTimeReal
+                    End If
                 End If
                 ' The window file is re-cut to cover only the span actually consumed, overwriting
                 ' the file cut at the top of the pass.

@@ -35,9 +35,20 @@ Partial Public Class FormMain
             Dim client As RestClient
             Dim request As IRestRequest
             Dim xf As Boolean = False
+            Dim theUploads As Integer = 0
             ' xf becomes True only after a transcript is parsed; a polling timeout leaves it
-            ' False, so the same segment is uploaded again.
+            ' False, so the same segment is uploaded again, three times at most; then the run
+            ' ends as a failed conversion and the segment's audio stays for the next one.
             While xf = False
+                theUploads += 1
+                If theUploads > 3 Then
+                    If cbxUILanguage.Checked = True Then
+                        MsgBox("转换失败，请稍后再试!", vbOKOnly, "注意")
+                    Else
+                        MsgBox("Convert failed, please try again later!", vbOKOnly, "注意")
+                    End If
+                    Exit For
+                End If
                 client = New RestClient
                 request = New RestRequest(theRootURL & "/php/baidu/baidu_pice_pictocn_3.php", Method.POST)
                 request.AddHeader("Content-Type", "audio/wav")
@@ -74,7 +85,7 @@ Partial Public Class FormMain
                             foTn.Close()
 
                             Dim theTranStre As String = theRtn
-                            Dim stw3 As New StreamWriter("\tmp\TranWav" & i & ".txt")
+                            Dim stw3 As New StreamWriter(IO.Path.Combine(IO.Path.GetTempPath(), "TranWav" & i & ".txt"))
                             stw3.Write(theTranStre)
                             stw3.Close()
 
@@ -111,8 +122,8 @@ Partial Public Class FormMain
                                     ' The array starts with one empty slot, so the first batch of
                                     ' words overwrites slot 0 instead of following it. For
                                     ' example, 3 words give slots 0–2, and 2 more then give slots
-                                    ' 3–4.
-                                    If ot = 1 Then
+                                    ' 3–4; a first batch of one word fills slot 0.
+                                    If ot = 1 AndAlso theStrst(0).Word Is Nothing Then
                                         ot = 0
                                     End If
                                     ReDim Preserve theStrst(ot + theWordSt.Count - 1)
@@ -239,6 +250,7 @@ Partial Public Class FormMain
             Dim theOriWav As String = theWavfn.Substring(0, theWavfn.Length - 3) & "wav"
             File.Delete(theOriWav)
 
+            ia += 1
             pgbProcessing.Value = CInt((ia / theFileS.Length) * 100)
 
             My.Forms.frmAcount.lblManey.Text = Math.Round(theManey, 2) & " W⁄*㎡"

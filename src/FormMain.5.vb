@@ -92,8 +92,8 @@ Partial Public Class FormMain
                 Dim re As JObject = client.Recognize(data, "pcm", 16000, options)
 
 
-                ' Unlike the first loop, a missing result shows the message but processing
-                ' continues with the next step.
+                ' As in the first loop, a missing result shows the message and pauses processing;
+                ' the combined file is closed first.
                 Try
                     e_speak_word = re.GetValue("result").ToString()
                 Catch ex As Exception
@@ -102,6 +102,8 @@ Partial Public Class FormMain
                     Else
                         MsgBox("An error occurs during speech recognition, processing has been paused. If the voice text has been modified, please re-copy the ““.pcm”” sound file in the folder voice file to the processing folder ““*\ wav””, put the ““.txt”” speech recognition text file Copy to the ““*\ text"" folder, and then click ""start"" to process", , "提示")
                     End If
+                    swr.Close()
+                    Exit Function
                 End Try
 
                 e_speak_word = Mid(e_speak_word, 2, e_speak_word.Length - 2) '去掉[""]引号
@@ -142,7 +144,8 @@ Partial Public Class FormMain
 
     Private Sub TextToTitle2()
 
-        ' Any exception here ends processing without a message.
+        ' Any exception here ends processing with a message and state 0, which frees the busy
+        ' check.
         Try
 
             If cbxMode_Auto.Checked = True Then
@@ -325,7 +328,12 @@ Partial Public Class FormMain
 
 
         Catch ex As Exception
-
+            theTd_TextToTitle_State = 0
+            If cbxUILanguage.Checked = True Then
+                MsgBox("字幕时间轴处理失败：" & ex.Message, , "提示")
+            Else
+                MsgBox("The subtitle timeline processing failed: " & ex.Message, , "提示")
+            End If
         End Try
     End Sub
 

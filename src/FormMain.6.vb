@@ -48,9 +48,9 @@ Partial Public Class FormMain
                 Dim theFolder_Title As String
 
                 If cbxUILanguage.Checked = True Then
-                    theFolder_Title = Replace(tbxTitleFolder.Text, Publics.getFileName_From_TotalPath(tbxTitleFolder.Text, "\"), "") + "##W"
+                    theFolder_Title = Strings.Left(tbxTitleFolder.Text, Len(tbxTitleFolder.Text) - Len(Publics.getFileName_From_TotalPath(tbxTitleFolder.Text, "\"))) + "##W"
                 Else
-                    theFolder_Title = Replace(tbxTitleFolder.Text, Publics.getFileName_From_TotalPath(tbxTitleFolder.Text, "\"), "") + "##"
+                    theFolder_Title = Strings.Left(tbxTitleFolder.Text, Len(tbxTitleFolder.Text) - Len(Publics.getFileName_From_TotalPath(tbxTitleFolder.Text, "\"))) + "##"
                 End If
 
                 Dim l As Integer
@@ -217,7 +217,7 @@ Partial Public Class FormMain
                     afterFileAll = Replace(afterFileAll, "<title展示项>" + replaceTitle + "</title展示项>", "<title展示项>" + (Len(ar_Mix_Purify(d)) + 1).ToString + "</title展示项>", 1, -1, CompareMethod.Binary)
 
                     Dim afterFileName As String
-                    afterFileName = tbxTitleFolder.Text + "\" + d.ToString + ".text"
+                    afterFileName = tbxTitleFolder.Text + "\" + instance_Number.ToString + ".text"
 
                     ' Output is always UTF-16, whatever encoding the source text used.
                     Dim readingStream_after As New System.IO.StreamWriter(afterFileName, False, System.Text.Encoding.Unicode)
@@ -314,7 +314,11 @@ Partial Public Class FormMain
             saveProj()
 
         Catch ex As Exception
-
+            If cbxUILanguage.Checked = True Then
+                MsgBox("字幕生成失败：" & ex.Message, , "提示")
+            Else
+                MsgBox("Title creation failed: " & ex.Message, , "提示")
+            End If
         End Try
 
     End Sub

@@ -36,13 +36,13 @@ Partial Public Class FormMain
         Dim img As System.Drawing.Bitmap = theImg.Clone(rect, Drawing.Imaging.PixelFormat.Format32bppArgb)
         theImg.Dispose()
         Dim canDel As Boolean = False
-        ' Retries until the delete succeeds; the loop has no other exit.
+        ' Retries every 0.1 s until the delete succeeds; the loop has no other exit.
         While canDel = False
             Try
                 File.Delete(theImgCacheFolder & "\ImgCache.png")
                 canDel = True
             Catch ex As Exception
-
+                fl_Time.Waiting(1)
             End Try
 
         End While
@@ -196,7 +196,7 @@ Partial Public Class FormMain
         Next
 
 
-        For i = 1 To infoStru.Length - 1
+        For i = 0 To infoStru.Length - 1
             GetDaleWidth(infoStru(i), dowList)
             ' A zero width or height scores 0, so that peak sorts after any scored one.
             If infoStru(i).Width <> 0 And infoStru(i).Height <> 0 Then
@@ -226,6 +226,7 @@ Partial Public Class FormMain
         ' Converts the chosen column back to seconds, 55/1800 s per pixel, then scales by 1.002.
         ' For example, theTime 100 with RightTime - LeftTime 20 gives 110 px, which is about 3.361
         ' s and becomes about 3.368 s.
+        img.Dispose()
         Return (infoStru(0).theTime + (infoStru(0).RightTime - infoStru(0).LeftTime) / 2) * px * 1.002
 
 

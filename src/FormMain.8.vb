@@ -22,6 +22,7 @@ Partial Public Class FormMain
             ' runs.
             Dim objStreamReaderTempleteSc As New StreamReader(Application.StartupPath & "\Templetes\PopCaption.prSc")
             Dim theTempleteSc_All As String = objStreamReaderTempleteSc.ReadToEnd()
+            objStreamReaderTempleteSc.Close()
 
             ' The rate from tbxRate is written as a "Video File: " line right after the format
             ' header. The per-title loop reads the frame rate back from that line.

@@ -93,12 +93,13 @@ Partial Public Class FormMain
                                     theTd_SplitAudioToPice_State = 2
                                 End If
 
-                                If theEnoughManey = True Then
+                                If theEnoughManey = True And theTd_SplitAudioToPice_State = 2 Then
                                     Dim theTd_PiceToText As New System.Threading.Thread(AddressOf ForwardPiceToText)
                                     theTd_PiceToText_State = 1
                                     theTd_PiceToText.Start()
                                 Else
-                                    ' No transcription starts in this branch. The flag is set back
+                                    ' No transcription starts in this branch (too little credit, or
+                                    ' the split failed). The flag is set back
                                     ' to True, so the next click tries again instead of staying
                                     ' blocked.
                                     theEnoughManey = True
@@ -164,7 +165,11 @@ Partial Public Class FormMain
             Next
             btnTrans_Click(sender, e)
         Catch ex As Exception
-
+            If cbxUILanguage.Checked = True Then
+                MsgBox("重新转录失败：" & ex.Message, , "提示")
+            Else
+                MsgBox("Transcribe again failed: " & ex.Message, , "提示")
+            End If
         End Try
     End Sub
 
@@ -422,7 +427,11 @@ Partial Public Class FormMain
                 End If
             End If
         Catch ex As Exception
-
+            If cbxUILanguage.Checked = True Then
+                MsgBox("字幕生成失败：" & ex.Message, , "提示")
+            Else
+                MsgBox("Title creation failed: " & ex.Message, , "提示")
+            End If
         End Try
 
     End Sub

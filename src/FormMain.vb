@@ -63,7 +63,7 @@ Partial Public Class FormMain
     ''' Win32 GetKeyState: a negative result (high bit set) means the key is down at the time of the
     ''' call; bit 0 set means a toggle key such as Caps Lock is on.
     ''' </summary>
-    Public Declare Function GetKeyState Lib "user32" (ByVal nVirtKey As Long) As Short
+    Public Declare Function GetKeyState Lib "user32" (ByVal nVirtKey As Integer) As Short
 
 
     ''' <summary>

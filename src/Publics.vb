@@ -105,7 +105,7 @@ Module Publics
 
     Public Function SplitCnAndEn_into_Sebrat(ByVal theStr As String) As Collections.ArrayList
 
-        Dim MyArr(Len(theStr) - 1) As String   '定义动态数组，避免定义大数组总是浪费资源，数量分配好也不能太大（太大大家受不了，报变量内存分配过大)
+        Dim MyArr(Len(theStr)) As String   '定义动态数组，避免定义大数组总是浪费资源，数量分配好也不能太大（太大大家受不了，报变量内存分配过大)
         Dim ArrDouHao() As String
         Dim RealStr() As String
         Dim j, k, t, i As Long, sign As Boolean   'sign只要是标记下一组起始位置的

@@ -105,7 +105,8 @@ Module fl_GetFileEncoding
                     lngUnicode = lngUnicode And &H7FFFFFFF
             End Select
 
-            strResult = strResult & ChrW(lngUnicode)
+            ' A code point past &HFFFF (a four-byte sequence) takes a surrogate pair.
+            strResult = strResult & If(lngUnicode > &HFFFF&, Char.ConvertFromUtf32(lngUnicode), ChrW(lngUnicode))
         Next
 
         UTFToUnicode = strResult

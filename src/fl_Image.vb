@@ -6,7 +6,7 @@ Module fl_Image
         Dim PixelGes(theLittleImg.Width, theLittleImg.Height) As Integer 'Gray con at position xy.'
         Dim PixelWei(theLittleImg.Width, theLittleImg.Height) As Integer 'Gray Weigth at position xy,as the before 1.2.3...'
         Dim xb, yb, xs, ys As Integer
-        Dim aPixel_BigImg_Get_EX As Integer, aIMG_Racing As Point
+        Dim aPixel_BigImg_Get_EX As Long, aIMG_Racing As Point
         '小图灰度化.'
         Dim PixelWei_Summ As Integer = 1
         For ys = 0 To theLittleImg.Height - 1
@@ -17,15 +17,14 @@ Module fl_Image
                 PixelWei(xs, ys) = PixelWei_Summ : PixelWei_Summ += 1
             Next
         Next
-        Dim PixelGes_Multi_Ex_Summ As Integer = 0
+        Dim PixelGes_Multi_Ex_Summ As Long = 0
         For ys = 0 To theLittleImg.Height - 1
             For xs = 0 To theLittleImg.Width - 1
                 ' Gray is 0.299R+0.587G+0.114B, rounded when stored as Integer. For example
                 ' (200,100,50) gives 59.8+58.7+5.7=124.2, stored as 124.
                 PixelGes(xs, ys) = theLittleImg.GetPixel(xs, ys).R * 0.299 + theLittleImg.GetPixel(xs, ys).G * 0.587 + theLittleImg.GetPixel(xs, ys).B * 0.114
-                ' This Integer sum grows roughly as 255*(W*H)^2/2. A 30x30 picture stays near 103
-                ' million, but a 100x100 one goes past Integer range and throws OverflowException
-                ' under default integer checks.
+                ' This sum grows roughly as 255*(W*H)^2/2, past Integer range for a 100x100
+                ' picture, so it is a Long.
                 PixelGes_Multi_Ex_Summ = PixelGes_Multi_Ex_Summ + PixelGes(xs, ys) * PixelWei(xs, ys)  '对小图进行灰度化.'
             Next
         Next
@@ -37,7 +36,7 @@ Module fl_Image
             Next
         Next
         '以上准备数据.'
-        aIMG_Racing = New Point()
+        aIMG_Racing = New Point(-1, -1)
         For yb = 0 To theBigImg.Height - theLittleImg.Height
             For xb = 0 To theBigImg.Width - theLittleImg.Width
                 aPixel_BigImg_Get_EX = 0
@@ -48,8 +47,7 @@ Module fl_Image
                 Next
                 ' A window counts as found only when its position-weighted gray sum equals the
                 ' little image's sum exactly. Each later hit overwrites the last, so the
-                ' bottom-most, then right-most, hit wins. With no hit the result stays (0,0),
-                ' which looks the same as a hit at the origin.
+                ' bottom-most, then right-most, hit wins. With no hit the result stays (-1,-1).
                 If aPixel_BigImg_Get_EX = PixelGes_Multi_Ex_Summ Then
                     aIMG_Racing.X = xb
                     aIMG_Racing.Y = yb
@@ -200,10 +198,10 @@ Module fl_Image
     '从大图里寻找小图块，最附近的一个,返回查找到的小图块坐标xy，以左上角为起点的小图左上角顶点的相对大图的坐标。
     '（未完成直线寻找，速度慢，成功率比findimgInimg2差一点。）
     Function FindIMG_In_IMG_FilePath(ByVal theBigIMGName As String, ByVal theLittleIMGName As String, Optional ByVal theLittleImgMaxEdgeLong As Integer = 15, Optional ByVal theCorrecRate_100 As Integer = 77) As Point
-        ' Image.FromFile keeps each file open while its image is alive.
-        Dim aBigIMGSource As Bitmap = CType(Image.FromFile(theBigIMGName), Bitmap)
-        Dim aLittleIMGSource As Bitmap = CType(Image.FromFile(theLittleIMGName), Bitmap)
-        Return FindIMG_In_IMG(aBigIMGSource, aLittleIMGSource, theLittleImgMaxEdgeLong, theCorrecRate_100)
+        ' Image.FromFile keeps each file open while its image is alive, so both are disposed.
+        Using aBigIMGSource As Bitmap = CType(Image.FromFile(theBigIMGName), Bitmap), aLittleIMGSource As Bitmap = CType(Image.FromFile(theLittleIMGName), Bitmap)
+            Return FindIMG_In_IMG(aBigIMGSource, aLittleIMGSource, theLittleImgMaxEdgeLong, theCorrecRate_100)
+        End Using
     End Function
 
     '从大图里寻找小图块，最附近的一个,返回查找到的小图块坐标xy，以左上角为起点的小图左上角顶点的相对大图的坐标。
@@ -378,9 +376,9 @@ Module fl_Image
     End Function
 
     Function FindIMG_In_IMG2_FilePath(ByVal theBigIMGName As String, ByVal theLittleIMGName As String, Optional ByVal theLittleScaleTo_EdgeLongLimit As Integer = 15, Optional ByVal theOutlineThreshold_255 As Integer = 15, Optional ByVal theCorrecRate_100 As Integer = 55, Optional ByVal theSpeed As Single = 1) As Point
-        Dim aBigIMGSource As Bitmap = CType(Image.FromFile(theBigIMGName), Bitmap)
-        Dim aLittleIMGSource As Bitmap = CType(Image.FromFile(theLittleIMGName), Bitmap)
-        Return FindIMG_In_IMG2(aBigIMGSource, aLittleIMGSource, theLittleScaleTo_EdgeLongLimit, theOutlineThreshold_255, theCorrecRate_100, theSpeed)
+        Using aBigIMGSource As Bitmap = CType(Image.FromFile(theBigIMGName), Bitmap), aLittleIMGSource As Bitmap = CType(Image.FromFile(theLittleIMGName), Bitmap)
+            Return FindIMG_In_IMG2(aBigIMGSource, aLittleIMGSource, theLittleScaleTo_EdgeLongLimit, theOutlineThreshold_255, theCorrecRate_100, theSpeed)
+        End Using
     End Function
 
     '从大图里寻找小图块，最附近的一个,返回查找到的小图块坐标xy，以左上角为起点的小图左上角顶点的相对大图的坐标。（未完成直线寻找，速度慢，成功率比findimgInimg2好一点，但更慢。）
@@ -513,9 +511,9 @@ Module fl_Image
 
     '从大图里寻找小图块，最附近的一个,返回查找到的小图块坐标xy，以左上角为起点的小图左上角顶点的相对大图的坐标。（未完成直线寻找，速度慢，成功率比findimgInimg2好一点，但更慢。）
     Function FindIMG_In_IMG3_FilePath(ByVal theBigIMGName As String, ByVal theLittleIMGName As String, Optional ByVal theLittleScaleTo_EdgeLongLimit As Integer = 15, Optional ByVal theOutlineThreshold_255 As Integer = 15, Optional ByVal theCorrecRate_100 As Integer = 55, Optional ByVal theSpeed As Single = 1) As Point
-        Dim aBigIMGSource As Bitmap = CType(Image.FromFile(theBigIMGName), Bitmap)
-        Dim aLittleIMGSource As Bitmap = CType(Image.FromFile(theLittleIMGName), Bitmap)
-        Return FindIMG_In_IMG3(aBigIMGSource, aLittleIMGSource, theLittleScaleTo_EdgeLongLimit, theOutlineThreshold_255, theCorrecRate_100)
+        Using aBigIMGSource As Bitmap = CType(Image.FromFile(theBigIMGName), Bitmap), aLittleIMGSource As Bitmap = CType(Image.FromFile(theLittleIMGName), Bitmap)
+            Return FindIMG_In_IMG3(aBigIMGSource, aLittleIMGSource, theLittleScaleTo_EdgeLongLimit, theOutlineThreshold_255, theCorrecRate_100)
+        End Using
     End Function
 
     '按附近点查找指定的小图
@@ -635,7 +633,7 @@ Module fl_Image
                         aMaxCorrectPoint = aEleY '记录离基点最近的点
                     End If
                 Next
-                aResult.X = aMaxCorrectPoint.x / theSizeSroomSize + theBasePoint.X : aResult.Y = (0 - aMaxCorrectPoint.y) / theSizeSroomSize + theBasePoint.Y
+                aResult.X = aMaxCorrectPoint.x / theSizeSroomSize + theBasePoint.X : aResult.Y = (aMaxCorrectPoint.y - theRange) / theSizeSroomSize + theBasePoint.Y
             End If
             Return aResult
         End If
@@ -647,7 +645,7 @@ Module fl_Image
         Dim aLittleIMG As Bitmap = CType(Image.FromFile(theLittleIMGFile), Bitmap)
         Dim a As New Point : a.X = -1 : a.Y = -1
         '按Icon颜色轮廓图找图.
-        a = FindIMG_In_IMG3(aBigIMG, aLittleIMG, theLittleImgMaxEdgeLong, theLittleImgMaxEdgeLong, FindIMG_theCorrecRate_100)
+        a = FindIMG_In_IMG3(aBigIMG, aLittleIMG, theLittleImgMaxEdgeLong, theCorrecRate_100:=FindIMG_theCorrecRate_100)
         If a.X > -1 Then
             a.X = theOffsetX + a.X : a.Y = theOffsetY + a.Y
         End If
@@ -686,9 +684,7 @@ Module fl_Image
         Dim aBigIMG As New Bitmap(CopyScreen(theControlForm, True, aXYOnForm, aYXOnForm, aWidthOnForm, aHeightOnForm))
         Dim alittleIMG As New Bitmap(theLittleIMG)
         Dim a As New Point(-1, -1)
-        ' By position, FindIMG_theCorrecRate_100 fills the outline-threshold parameter and 77
-        ' fills the correct-rate parameter.
-        a = FindIMG_In_IMG3(aBigIMG, alittleIMG, FindIMG_theLittleImgMaxEdgeLongLimit, FindIMG_theCorrecRate_100, 77)
+        a = FindIMG_In_IMG3(aBigIMG, alittleIMG, FindIMG_theLittleImgMaxEdgeLongLimit, theCorrecRate_100:=FindIMG_theCorrecRate_100)
         If a.X > -1 Then
             a.X = aXYOnForm + a.X : a.Y = aYXOnForm + a.Y
         End If
@@ -771,6 +767,7 @@ Module fl_Image
         Dim theImg As New Bitmap(size.Width, size.Height) '传图：Bitmap
         Dim theGraphics As Graphics = Graphics.FromImage(theImg) 'Bitmap 转为 Graphics.
         theGraphics.CopyFromScreen(sp, sp, size)
+        If MeHide Then theControlForm.Show()
         Return theImg
     End Function
 
@@ -791,16 +788,18 @@ Module fl_Image
             theControlForm.Hide() : Waiting(theSpeed * 6)
         End If
         Dim aResultImg As Bitmap
-        ' Retries with no limit until one capture succeeds. If the clipboard holds no image,
-        ' GetImage returns Nothing, the Width access throws, and the Catch waits and tries again.
-        Do While True
+        ' Tries up to 10 captures. If the clipboard holds no image, GetImage returns Nothing, the
+        ' Width access throws, and the Catch waits and tries again; after the last the result is
+        ' Nothing.
+        Dim aTries As Integer = 0
+        Do While aTries < 10
             Try
-                ' A value of -1 takes the full primary-screen width or height.
-                If theWidth = -1 Then
+                ' A value of -1 or 0 takes the full primary-screen width or height.
+                If theWidth <= 0 Then
                     Dim screenBound As Rectangle = Screen.PrimaryScreen.Bounds
                     theWidth = screenBound.Width
                 End If
-                If theHeight = -1 Then
+                If theHeight <= 0 Then
                     Dim screenBound As Rectangle = Screen.PrimaryScreen.Bounds
                     theHeight = screenBound.Height
                 End If
@@ -824,6 +823,7 @@ Module fl_Image
                 Next
                 Exit Do
             Catch ex As Exception
+                aTries += 1
                 Waiting(theSpeed * 3)
             End Try
         Loop
@@ -835,7 +835,7 @@ Module fl_Image
     'ARGB值XYZ平分数值,绿+红连续出现，青绿色，绿+蓝 同时出现，靛蓝色，蓝+红连续出现，紫色，有绿，有红，无蓝，黄色，有绿，无红，无蓝，绿色，有绿，无红，有蓝，青色，有绿，无红，无蓝，黄色，无绿，有红，有蓝，紫色.
     Private Function ARGBtoR_G_B(theRGBValue As Long) As truXYZInt
         Dim aResult As truXYZInt
-        aResult.x = 255 + theRGBValue \ 256 \ 256 : aResult.y = 255 + (theRGBValue \ 256) Mod 256 : aResult.z = 255 + theRGBValue Mod 256 : Return aResult
+        aResult.x = (theRGBValue >> 16) And 255 : aResult.y = (theRGBValue >> 8) And 255 : aResult.z = theRGBValue And 255 : Return aResult
     End Function
 
     '将RGB颜色值转置为灰度值
@@ -846,9 +846,9 @@ Module fl_Image
 
     '颜色值的色彩方向判定
     Private Function getColorLook(theRGBColorNum As Long) As String
-        Dim aColor_R As Integer = 255 + theRGBColorNum \ 256 \ 256
-        Dim aColor_G As Integer = 255 + (theRGBColorNum \ 256) Mod 256
-        Dim aColor_B As Integer = 255 + theRGBColorNum Mod 256
+        Dim aColor_R As Integer = (theRGBColorNum >> 16) And 255
+        Dim aColor_G As Integer = (theRGBColorNum >> 8) And 255
+        Dim aColor_B As Integer = theRGBColorNum And 255
         '判断颜色色系：绿+红连续出现，青绿色，绿+蓝 同时出现，靛蓝色，蓝+红连续出现，紫色，有绿，有红，无蓝，黄色，有绿，无红，无蓝，绿色，
         '               有绿，无红，有蓝，青色，有绿，无红，无蓝，黄色，无绿，有红，有蓝，紫色.
         If aColor_B > aColor_G > aColor_R Then
@@ -912,6 +912,7 @@ Module fl_Image
             ' Places a 141x30 mark 10 px from the right and 18 px from the bottom. On 800x600 it
             ' covers (649,552) to (790,582).
             CreateIMGWater(JpgPath, ResourceStrings.StringDecoder.Decode(2560), Img.Width - 151, Img.Height - 48, 141, 30, aIMGWaterName)
+            Img.Dispose()
             ' Replaces every occurrence of the picture's path in the text, so the description
             ' points at the watermarked copies.
             theFullTxt = Replace(theFullTxt, JpgPath, aIMGWaterName)
@@ -921,6 +922,7 @@ Module fl_Image
         Dim sw As New IO.StreamWriter(theIntroFilePath, False)
         sw.Write(theFullTxt)
         sw.Close()
+        Return True
     End Function
 
     '创建水印IMG
@@ -945,6 +947,7 @@ Module fl_Image
             Catch ex As Exception
                 MsgBox(ResourceStrings.StringDecoder.Decode(2674) & ResultIMGName_jpg)
             End Try
+            gGraphicsPainter.Dispose() : imgMarkWater.Dispose() : imgWorking.Dispose()
             Return True
         Else
             '未产生水印的情况下. 
@@ -953,6 +956,7 @@ Module fl_Image
             Catch ex As Exception
                 MsgBox(ResourceStrings.StringDecoder.Decode(2674) & ResultIMGName_jpg)
             End Try
+            gGraphicsPainter.Dispose() : imgMarkWater.Dispose() : imgWorking.Dispose()
             Return False
         End If
     End Function

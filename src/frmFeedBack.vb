@@ -13,6 +13,14 @@ Public Class frmFeedBack
     ''' </summary>
     Private Sub btnSubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSubmit.Click
         Try
+            ' After a send the box is hidden; 我还有意见 first brings it back, emptied, and the
+            ' next click sends what is written in it.
+            If btnSubmit.Text = "我还有意见" And tbxOnly.Left = 500 Then
+                tbxOnly.Left = 2
+                tbxOnly.Text = ""
+                tbxOnly.BringToFront()
+                Exit Sub
+            End If
 
             If btnSubmit.Text = "发送" Or btnSubmit.Text = "我还有意见" Then
 
@@ -64,7 +72,7 @@ Public Class frmFeedBack
             End If
 
         Catch ex As Exception
-
+            MsgBox("发送失败：" & ex.Message)
         End Try
     End Sub
 

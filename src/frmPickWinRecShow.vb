@@ -5,7 +5,7 @@ Public Class frmPickWinRecShow
     ''' Four 1-pixel panels draw the frame; the Control-colored rest is see-through via
     ''' TransparencyKey.
     ''' </summary>
-    Private Sub frmFindRecShow_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+    Private Sub frmFindRecShow_Resize(sender As Object, e As EventArgs) Handles Me.Resize, Me.Move
         Me.pnlLeft.Left = 0
         Me.pnlLeft.Top = 0
         Me.pnlLeft.Width = 1
@@ -26,12 +26,13 @@ Public Class frmPickWinRecShow
         Me.pnlButtom.Width = Me.Width - 2
         Me.pnlButtom.Height = 1
 
-        ' The receiver takes the same bounds, then hides; only VisibleChanged shows it.
+        ' The receiver takes the same bounds on each move or resize, then hides unless the frame
+        ' is shown; VisibleChanged shows it with the frame.
         Me.theResFrm.Show()
         Me.theResFrm.Location = Me.Location
         Me.theResFrm.Width = Me.Width
         Me.theResFrm.Height = Me.Height
-        Me.theResFrm.Hide()
+        If Not Me.Visible Then Me.theResFrm.Hide()
 
     End Sub
 

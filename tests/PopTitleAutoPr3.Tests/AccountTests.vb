@@ -112,6 +112,12 @@ Public Class AccountTests
                            theFeedBack.tbxOnly.Text = "More fonts, please"
                            Click(theFeedBack, "btnSubmit_Click")
                            Assert.Equal("我还有意见", theFeedBack.btnSubmit.Text)
+                           ' More feedback: the box comes back empty, and the next click sends it.
+                           Click(theFeedBack, "btnSubmit_Click")
+                           Assert.Equal("我还有意见", theFeedBack.btnSubmit.Text)
+                           Assert.Equal("", theFeedBack.tbxOnly.Text)
+                           Assert.InRange(theFeedBack.tbxOnly.Left, 0, theFeedBack.ClientSize.Width - 1)
+                           theFeedBack.tbxOnly.Text = "And karaoke"
                            Click(theFeedBack, "btnSubmit_Click")
                            Assert.Equal("知道啦，马上回复", theFeedBack.btnSubmit.Text)
                        End Using
@@ -120,7 +126,7 @@ Public Class AccountTests
                        Started(theService)
                        SignIn(theMail, "secret")
                        PopTitleAutoPr3.My.MyProject.Forms.frmFeedBack.Show()
-                       Assert.Equal("More fonts, please", PopTitleAutoPr3.My.MyProject.Forms.frmFeedBack.tbxOnly.Text)
+                       Assert.Equal("And karaoke", PopTitleAutoPr3.My.MyProject.Forms.frmFeedBack.tbxOnly.Text)
                    End Sub)
         theService.Stop()
     End Sub

@@ -87,6 +87,25 @@ Public Class TitleTests
     End Sub
 
     <Fact>
+    Public Sub AutoTitlesThatFailAreToldAndLeaveTheStepFree()
+        Dim theFolder = NewFolder()
+        OnUiThread(Sub()
+                       Using theDialogs As New DialogCatcher
+                           Dim theForm = AutoForm(theFolder)
+                           theForm.tbxMaxTitleLeng.Text = "four"
+                           Assert.Equal(0, AutoTitlesBy(theForm, "btnCreateTitles_Click"))
+                           Dim theEnd As DateTime = DateTime.Now.AddSeconds(5)
+                           While theDialogs.Messages.Count = 0 And DateTime.Now < theEnd
+                               Application.DoEvents()
+                           End While
+                           Assert.StartsWith("The subtitle timeline processing failed: ", Assert.Single(theDialogs.Messages))
+                           theForm.tbxMaxTitleLeng.Text = "4"
+                           Assert.Equal(2, AutoTitlesBy(theForm, "btnCreateTitles_Click"))
+                       End Using
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TitlesAreMadeAgainIntoTheFolderOfAFinishedTrack()
         Dim theFolder = NewFolder()
         OnUiThread(Sub()

@@ -97,6 +97,45 @@ Public Class TranscribeTests
     End Sub
 
     <Fact>
+    Public Sub AFailedSplitIsToldAndLeavesTheStepFreeForTheNextTry()
+        Dim theService = NewService()
+        Dim theFolder = NewFolder()
+        OnUiThread(Sub()
+                       ForgetAccount()
+                       Using theDialogs As New DialogCatcher
+                           Dim theForm = Started(theService)
+                           theService.SetCredit(theMail, 5)
+                           SignIn(theMail, "secret")
+                           ' Not a recording the encoder can read.
+                           theDialogs.FileToOpen = Path.Combine(theFolder, "talk.wav")
+                           File.WriteAllText(theDialogs.FileToOpen, "no sound here")
+                           Click(theForm, "btnWav_Click")
+                           ' The split's message box is on the split's thread, which the form's thread joins.
+                           Dim theSplitMessages As New List(Of String)
+                           Dim theWatcher As New System.Threading.Timer(Sub()
+                                                                            For Each theBox In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                                                                theBox.Invoke(Sub()
+                                                                                                  theSplitMessages.Add(CStr(theBox.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(theBox)))
+                                                                                                  theBox.Close()
+                                                                                              End Sub)
+                                                                            Next
+                                                                        End Sub, Nothing, 200, 200)
+                           For theTry As Integer = 1 To 2
+                               Click(theForm, "btnTrans_Click")
+                               Assert.Equal(theTry, theSplitMessages.Count)
+                               Assert.StartsWith("Audio split failed: ", theSplitMessages.Last())
+                               Assert.Equal(0, CInt(FieldOf(theForm, "theTd_SplitAudioToPice_State")))
+                               Assert.Equal(0, CInt(FieldOf(theForm, "theTd_PiceToText_State")))
+                           Next
+                           theWatcher.Dispose()
+                           Assert.Empty(theDialogs.Messages)
+                       End Using
+                   End Sub)
+        Assert.False(File.Exists(Path.Combine(theFolder, "talk.wav_ISFINISHED.txt")))
+        theService.Stop()
+    End Sub
+
+    <Fact>
     Public Sub WhenTheServiceRefusesAPieceTheNoCreditMessageEndsTheRun()
         Dim theService = NewService()
         Dim theFolder = NewFolder()

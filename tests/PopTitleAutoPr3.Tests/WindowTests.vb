@@ -56,4 +56,21 @@ Public Class WindowTests
                        Assert.Equal(Application.StartupPath & "\Title.text", theForm.tbxTempleteTitleFile.Text)
                    End Sub)
     End Sub
+
+    <Fact>
+    Public Sub TheFramesReceiverFollowsItToAnotherWindowAndStaysShown()
+        OnUiThread(Sub()
+                       Dim theFrame As New PopTitleAutoPr3.frmPickWinRecShow With {.StartPosition = FormStartPosition.Manual, .Bounds = New Rectangle(100, 100, 300, 200)}
+                       theFrame.Show()
+                       ' A window of the same size elsewhere, then one of another size.
+                       theFrame.Location = New Point(400, 150)
+                       Application.DoEvents()
+                       Assert.Equal(theFrame.Location, theFrame.theResFrm.Location)
+                       theFrame.Bounds = New Rectangle(50, 60, 200, 120)
+                       Application.DoEvents()
+                       Assert.True(theFrame.theResFrm.Visible)
+                       Assert.Equal(theFrame.Bounds, theFrame.theResFrm.Bounds)
+                       theFrame.Close()
+                   End Sub)
+    End Sub
 End Class
