@@ -185,7 +185,7 @@ Public Class TitleTests
                        Dim theForm = Started(Nothing)
                        theForm.tbxTextHand.Text = theText
                        theForm.tbxTempleteTitleFile.Text = Application.StartupPath & "\Templetes\PopCaption.prSc"
-                       theForm.tbxTitleFolder.Text = theFolder
+                       theForm.tbxTitleFolder.Text = Directory.CreateDirectory(Path.Combine(theFolder, "titles")).FullName
                        Click(theForm, "btnCreateTitles_Click")
                        theForm.rdbPrSrt.Checked = True
                        Click(theForm, "btnPutTitiles_Click")
