@@ -137,7 +137,7 @@ Public Class DialogCatcher
     Private Sub theTimer_Tick(sender As Object, e As EventArgs) Handles theTimer.Tick
         For Each theForm As Form In Application.OpenForms.Cast(Of Form).ToList()
             If theForm.GetType().Name = "MessageBoxForm" Then
-                Messages.Add(CStr(theForm.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(theForm)))
+                Messages.Add(MessageText(theForm))
                 theForm.Close()
             ElseIf theForm.GetType().Name = "DialogForm" AndAlso theForm.Visible Then
                 Dim theControls = AllControls(theForm)
@@ -146,6 +146,11 @@ Public Class DialogCatcher
             End If
         Next
     End Sub
+
+    ''' <summary>The text that a message box shows.</summary>
+    Public Shared Function MessageText(ByVal theBox As Form) As String
+        Return CStr(theBox.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(theBox))
+    End Function
 
     Private Function AllControls(ByVal theParent As Control) As List(Of Control)
         Dim theList As New List(Of Control)

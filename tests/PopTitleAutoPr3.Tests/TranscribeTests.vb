@@ -115,7 +115,7 @@ Public Class TranscribeTests
                            Dim theWatcher As New System.Threading.Timer(Sub()
                                                                             For Each theBox In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
                                                                                 theBox.Invoke(Sub()
-                                                                                                  theSplitMessages.Add(CStr(theBox.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(theBox)))
+                                                                                                  theSplitMessages.Add(DialogCatcher.MessageText(theBox))
                                                                                                   theBox.Close()
                                                                                               End Sub)
                                                                             Next
