@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices
-Imports AipSdk
+Imports Baidu.Aip
 Imports Newtonsoft.Json.Linq
 Imports Microsoft.Win32
 Imports System.IO

@@ -211,9 +211,9 @@ Partial Public Class FormMain
                 useType = "free"
             End If
 
-            ' The length is in seconds, read with ffme.exe from the program folder. Pieces are
+            ' The length is in seconds, read with FFMPEG.EXE from the program folder. Pieces are
             ' written beside the input as <input>_Time<n>_LINK.m4a.
-            Dim totleDur As Single = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath + "\ffme.exe", tbxWav.Text)
+            Dim totleDur As Single = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath + "\FFMPEG.EXE", tbxWav.Text)
 
             Dim theAllTitleText As String = "" ''用来存储整篇标题的文本
             Dim theNum As Integer = 0
@@ -260,7 +260,7 @@ Partial Public Class FormMain
                     ' Probe cut: it starts two title spans (about 36.67 s) past hasSplit and lasts
                     ' one span (about 18.33 s). getMaxSplitTime then measures longestTime on this
                     ' probe.
-                    SplitAudioWithFfmpeg(Application.StartupPath + "\ffme.exe", Trim(tbxWav.Text),
+                    SplitAudioWithFfmpeg(Application.StartupPath + "\FFMPEG.EXE", Trim(tbxWav.Text),
                                          hasSplit + singleTitleTime * 2, singleTitleTime, tbxWav.Text + "_Time" + theNum.ToString + "_.m4a", theFinal, False)
                     baiduCharsMax = baiduCharsMax / 3
 
@@ -281,7 +281,7 @@ Partial Public Class FormMain
                     ' The piece starts at hasSplit and lasts two spans plus longestTime. For
                     ' example, with hasSplit = 0 and longestTime = 5 it runs from 0 to 41.67 s,
                     ' and the next piece starts at 41.67 s.
-                    SplitAudioWithFfmpeg(Application.StartupPath + "\ffme.exe", Trim(tbxWav.Text),
+                    SplitAudioWithFfmpeg(Application.StartupPath + "\FFMPEG.EXE", Trim(tbxWav.Text),
                     hasSplit, singleTitleTime * 2 + longestTime, Trim(tbxWav.Text) + "_Time" + theNum.ToString + "_LINK.m4a", theFinal, True)
                     '取跟头
                     Dim sw As New StreamWriter(tbxWav.Text + "_Time" + theNum.ToString + "_LINK.txt")
@@ -295,7 +295,7 @@ Partial Public Class FormMain
                     useType = "必须续费"
                 Else
                     Try
-                        SplitAudioWithFfmpeg(Application.StartupPath + "\ffme.exe", Trim(tbxWav.Text),
+                        SplitAudioWithFfmpeg(Application.StartupPath + "\FFMPEG.EXE", Trim(tbxWav.Text),
                                              hasSplit, LongPice, tbxWav.Text + "_Time" + theNum.ToString + "_LINK.m4a", theFinal, True)
                         '取跟头
                         Dim sw As New StreamWriter(tbxWav.Text + "_Time" + theNum.ToString + "_LINK.txt")

@@ -1,5 +1,5 @@
 Imports System.Text
-Imports AipSdk
+Imports Baidu.Aip
 Imports Newtonsoft.Json.Linq
 Imports Newtonsoft.Json
 

@@ -9,7 +9,7 @@ Public Class AudioTests
     <Fact>
     Public Sub TheLengthIsReadBackAndAPieceIsCutToTheAskedLengthOrToTheEnd()
         Dim theForm As New PopTitleAutoPr3.FormMain
-        Dim theFfmpeg As String = Application.StartupPath & "\ffme.exe"
+        Dim theFfmpeg As String = Application.StartupPath & "\FFMPEG.EXE"
         Assert.Equal(8.0F, CSng(CallMember(theForm, "GetAudioDurationByFfmpegEXEinCMD", theFfmpeg, theWav)), 1)
         Dim thePiece As String = Path.Combine(theFolder, "piece.m4a")
         CallMember(theForm, "SplitAudioWithFfmpeg", theFfmpeg, theWav, 1.5, 2.0, thePiece, False, True)
