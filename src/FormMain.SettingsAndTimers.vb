@@ -14,7 +14,7 @@ Partial Public Class FormMain
         saveProj()
     End Sub
 
-    Private Sub cbxMode_Auto_CheckedChanged_2(sender As Object, e As EventArgs) Handles cbxMode_Auto.Click, cbxMode_Hand.Click
+    Private Sub cbxMode_Click(sender As Object, e As EventArgs) Handles cbxMode_Auto.Click, cbxMode_Hand.Click
         If cbxMode_Auto.Checked = True Then
             tbxTextHand.Text = ""
 
@@ -181,7 +181,7 @@ Partial Public Class FormMain
 
     End Sub
 
-    Private Sub cbxMode_Autof_CheckedChanged(sender As Object, e As EventArgs) Handles cbxMode_Auto.CheckedChanged
+    Private Sub cbxMode_Auto_CheckedChanged(sender As Object, e As EventArgs) Handles cbxMode_Auto.CheckedChanged
 
     End Sub
 
@@ -208,7 +208,7 @@ Partial Public Class FormMain
     End Sub
 
 
-    Private Sub tbxMaxTitleLeng_TextChanged_1(sender As Object, e As EventArgs) Handles tbxMaxTitleLeng.TextChanged
+    Private Sub tbxMaxTitleLeng_TextChanged(sender As Object, e As EventArgs) Handles tbxMaxTitleLeng.TextChanged
 
     End Sub
 
@@ -258,7 +258,7 @@ Partial Public Class FormMain
 
     End Sub
 
-    Private Sub Button1_Click_2(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         btnTotalAI_Click(sender, e)
     End Sub
 
@@ -334,7 +334,7 @@ Partial Public Class FormMain
         End If
     End Sub
 
-    Private Sub Button2_Click_2(sender As Object, e As EventArgs) Handles btnRemove.Click
+    Private Sub btnRemove_Click(sender As Object, e As EventArgs) Handles btnRemove.Click
 
         tbxProcessing.Text = ""
         theProcessStep = theDefStep
@@ -412,7 +412,7 @@ Partial Public Class FormMain
         frmUpdate.Show()
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles cbxUILanguage.CheckedChanged
+    Private Sub cbxUILanguage_CheckedChanged(sender As Object, e As EventArgs) Handles cbxUILanguage.CheckedChanged
 
     End Sub
 End Class

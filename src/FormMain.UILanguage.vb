@@ -215,11 +215,10 @@ Partial Public Class FormMain
     End Sub
 
     ''' <summary>
-    ''' The Handles clause connects this to btnFeedback, whatever the method's name says. Show opens
-    ''' the default instance without blocking, which is the same instance whose texts the language
-    ''' switch sets.
+    ''' Show opens the default instance without blocking, which is the same instance whose texts the
+    ''' language switch sets.
     ''' </summary>
-    Private Sub Button2_Click_3(sender As Object, e As EventArgs) Handles btnFeedback.Click
+    Private Sub btnFeedback_Click(sender As Object, e As EventArgs) Handles btnFeedback.Click
         '反馈
         frmFeedBack.Show()
     End Sub

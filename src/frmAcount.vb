@@ -193,7 +193,7 @@ Public Class frmAcount
         End Try
     End Sub
 
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(sender As System.Object, e As System.EventArgs) Handles btnCancel.Click
         Try
 
             Dim myRestClient As New RestSharp.RestClient()

@@ -66,7 +66,7 @@ Public Class AccountTests
         ' Cancel forgets it again.
         OnUiThread(Sub()
                        Started(theService)
-                       Click(Account(), "Button1_Click")
+                       Click(Account(), "btnCancel_Click")
                    End Sub)
         OnUiThread(Sub()
                        Started(theService)
@@ -103,7 +103,7 @@ Public Class AccountTests
                        Using theDialogs As New DialogCatcher
                            Dim theForm = Started(theService)
                            SignIn(theMail, "secret")
-                           Click(theForm, "Button2_Click_3")
+                           Click(theForm, "btnFeedback_Click")
                            Dim theFeedBack = PopTitleAutoPr3.My.MyProject.Forms.frmFeedBack
                            Assert.Equal("", theFeedBack.tbxOnly.Text)
                            Click(theFeedBack, "btnSubmit_Click")

@@ -51,7 +51,7 @@ Public Class ProjectTests
                            Assert.Equal({"12", "0.5", "25", theTemplete}, {theForm.tbxMaxTitleLeng.Text, theForm.tbxTitleExLong.Text, theForm.tbxRate.Text, theForm.tbxTempleteTitleFile.Text})
                            Assert.EndsWith("LocalizedAudio", theForm.tbxTitleFolder.Text)
 
-                           Click(theForm, "Button2_Click_2")
+                           Click(theForm, "btnRemove_Click")
                            Assert.Equal("", theForm.tbxTempleteTitleFile.Text)
                            Assert.True(theForm.rdbPrSrt.Checked)
                            Assert.Equal({"", "True"}, {ProjectOf(theText)("tbxTempleteTitleFile"), ProjectOf(theText)("rdbPrSrt")})
