@@ -9,16 +9,17 @@ Partial Public Class FormMain
 
 #Region "获取最长分割时间"
     Private Function getMaxSplitTime(ByVal theWavFile As String, ByVal theFfmpegFile As String, ByVal theImgCacheFolder As String) As Single
-        Dim num As Double = 55.0
-        Dim price1 As Integer = 30 * 60
-        Dim lazyVideoPixsWidth As Integer = 240
-        Dim px As Double = num / price1
+        Dim theWindowSeconds As Double = 55.0
+        Dim thePicWidth As Integer = 30 * 60
+        Dim thePicHeight As Integer = 240
+        Dim theSecondsPerPixel As Double = theWindowSeconds / thePicWidth
         Dim theDur As Single = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath & "\FFMPEG.EXE", theWavFile)
-        ' Width is sized so each pixel covers 55/1800 s, the same ratio as px. A 110 s file gives
-        ' 3600 pixels. px is computed before this line, so it still uses 1800.
-        price1 = theDur / 55 * 1800
+        ' Width is sized so each pixel covers 55/1800 s, the same ratio as theSecondsPerPixel. A
+        ' 110 s file gives 3600 pixels. theSecondsPerPixel is computed before this line, so it still
+        ' uses 1800.
+        thePicWidth = theDur / 55 * 1800
         Directory.CreateDirectory(theImgCacheFolder)
-        executeCMD_getINFO(Application.StartupPath, "ffmpeg -i """ & theWavFile & """ -filter_complex showwavespic=s=" & price1 & "x" & lazyVideoPixsWidth & ":colors=white:split_channels=1 -frames:v 1 -y """ & theImgCacheFolder & "\ImgCache.png""")
+        executeCMD_getINFO(Application.StartupPath, "ffmpeg -i """ & theWavFile & """ -filter_complex showwavespic=s=" & thePicWidth & "x" & thePicHeight & ":colors=white:split_channels=1 -frames:v 1 -y """ & theImgCacheFolder & "\ImgCache.png""")
         fl_Time.WaitingSeconds(1)
         Dim theImg As Bitmap
         Try
@@ -132,15 +133,15 @@ Partial Public Class FormMain
         Next
         '去除三点之内的峰
         For CountInt = 1 To daleList.Count - 2
-            Dim rightBool As Boolean = False
             Dim LeftBool As Boolean = False
+            Dim rightBool As Boolean = False
             If daleList(CountInt).theTime = daleList(CountInt - 1).theTime + 1 Then
-                rightBool = True
-            End If
-            If daleList(CountInt).theTime = daleList(CountInt + 1).theTime - 1 Then
                 LeftBool = True
             End If
-            If rightBool And LeftBool Then
+            If daleList(CountInt).theTime = daleList(CountInt + 1).theTime - 1 Then
+                rightBool = True
+            End If
+            If LeftBool And rightBool Then
                 Dim dale As struAudioDale = daleList(CountInt)
                 dale.RemoveMe = True
                 daleList(CountInt) = dale
@@ -153,20 +154,18 @@ Partial Public Class FormMain
         daleList = daleListNoNeed
         '去除三点之内的谷
         For CountInt = 1 To dowList.Count - 2
-            Dim rightBool As Boolean = False
             Dim LeftBool As Boolean = False
+            Dim rightBool As Boolean = False
 
-            For Each ccc In dowList
-                If dowList(CountInt).theTime = dowList(CountInt - 1).theTime + 1 Then
-                    rightBool = True
-                End If
-                If dowList(CountInt).theTime = dowList(CountInt + 1).theTime - 1 Then
-                    LeftBool = True
-                End If
-            Next
+            If dowList(CountInt).theTime = dowList(CountInt - 1).theTime + 1 Then
+                LeftBool = True
+            End If
+            If dowList(CountInt).theTime = dowList(CountInt + 1).theTime - 1 Then
+                rightBool = True
+            End If
 
 
-            If rightBool And LeftBool Then
+            If LeftBool And rightBool Then
                 Dim dale As struAudioDale = dowList(CountInt)
                 dale.RemoveMe = True
                 dowList(CountInt) = dale
@@ -184,14 +183,6 @@ Partial Public Class FormMain
         infoInt = 0
         For Each Info In daleList
             infoStru(infoInt) = Info
-            infoInt += 1
-        Next
-
-        Dim infoStruTro As struAudioDale()
-        ReDim infoStruTro(dowList.Count - 1)
-        infoInt = 0
-        For Each Info In dowList
-            infoStruTro(infoInt) = Info
             infoInt += 1
         Next
 
@@ -227,7 +218,7 @@ Partial Public Class FormMain
         ' For example, theTime 100 with RightTime - LeftTime 20 gives 110 px, which is about 3.361
         ' s and becomes about 3.368 s.
         img.Dispose()
-        Return (infoStru(0).theTime + (infoStru(0).RightTime - infoStru(0).LeftTime) / 2) * px * 1.002
+        Return (infoStru(0).theTime + (infoStru(0).RightTime - infoStru(0).LeftTime) / 2) * theSecondsPerPixel * 1.002
 
 
     End Function

@@ -12,7 +12,6 @@ Partial Public Class FormMain
 
     Private Sub SplitAudioToPice()
         Dim AudioLong As Long = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath + ResourceStrings.StringDecoder.KX0HrYNeb(2520), Trim(tbxWav.Text))
-        Dim pathName = ""
         Dim aCount = 0
         Dim splitDuration As Double = 55
         Dim preCheckTime As Integer = 1800
@@ -21,7 +20,6 @@ Partial Public Class FormMain
         Dim TimeScale As Double = splitDuration / preCheckTime
         Dim startTime As Double = 0
         Dim tmThreshold = 6
-        Dim startEndTheeshold = 5
         Dim EORend As Boolean = False
         Dim kWidth As Integer
         Dim kSplit As Integer
@@ -34,16 +32,14 @@ Partial Public Class FormMain
             End If
             ' When less than 55 s remains, the rest becomes the final window. The loop exits at
             ' the top of the next pass.
-            If AudioLong - startTime < 55 Then
+            If AudioLong - startTime < splitDuration Then
                 splitDuration = AudioLong - startTime
                 EORend = True
             End If
             SplitAudioWithFfmpeg(Application.StartupPath + ResourceStrings.StringDecoder.KX0HrYNeb(2520), Trim(tbxWav.Text), startTime, splitDuration, tbxWav.Text & "_杞\" & aCount & ResourceStrings.StringDecoder.KX0HrYNeb(4486), EORend, False)
             Dim theSplitDuration As Double
-            Dim flag_BEST_changeems As Single
             ' The duration of the cut file is measured rather than assumed to be 55 s.
             theSplitDuration = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath + ResourceStrings.StringDecoder.KX0HrYNeb(2520), tbxWav.Text & "_杞\" & aCount & ResourceStrings.StringDecoder.KX0HrYNeb(4486))
-            flag_BEST_changeems = preCheckTime
             ' The image width is the measured duration of the window in TimeScale columns, so each
             ' column stays at TimeScale seconds. Example: a 27.5 s final window gives 900 columns.
             preCheckTime = theSplitDuration / TimeScale
@@ -53,13 +49,13 @@ Partial Public Class FormMain
             Dim thePreCheckImageCloned As System.Drawing.Bitmap
             Dim DaleTopPoints As ArrayList
             Dim DaleBotPoints As ArrayList
-            Dim insertDaleTopP As struAudioDale
+            Dim insertDalePoint As struAudioDale
             Dim TopLeftFinished As Boolean
             Dim TopRightFinished As Boolean
             Dim TopLeftNoDale As Boolean
             Dim TopRightNoDale As Boolean
-            Dim BotEnd As Boolean
-            Dim TopEnd As Boolean
+            Dim RightEnd As Boolean
+            Dim LeftEnd As Boolean
             cmdParameter = ResourceStrings.StringDecoder.KX0HrYNeb(5066) & tbxWav.Text & "_杞\" & aCount & ResourceStrings.StringDecoder.KX0HrYNeb(5104) & preCheckTime & ResourceStrings.StringDecoder.KX0HrYNeb(5182) & preCheckHeight & ResourceStrings.StringDecoder.KX0HrYNeb(5188) & Trim(tbxWav.Text) & "_杞\" & aCount & ResourceStrings.StringDecoder.KX0HrYNeb(5220)
             executeCMD_getINFO(ResourceStrings.StringDecoder.KX0HrYNeb(5234), cmdParameter)
             ' This fixed pause is the only wait between running the converter and loading the
@@ -79,20 +75,20 @@ Partial Public Class FormMain
             TopRightFinished = False
             TopLeftNoDale = False
             TopRightNoDale = False
-            BotEnd = False
-            TopEnd = False
+            RightEnd = False
+            LeftEnd = False
             For kWidth = 0 To thePreCheckImageCloned.Width - 1
                 For kHeight = 0 To thePreCheckImageCloned.Height - 1
                     ' Only the red channel is tested. R = 255 in the top row gives a top point,
                     ' and R = 0 in the bottom row gives a bottom point.
                     If kHeight = 0 AndAlso thePreCheckImageCloned.GetPixel(kWidth, kHeight).R = 255 Then
-                        insertDaleTopP.theTime = kWidth
-                        insertDaleTopP.Height = kHeight
-                        DaleTopPoints.Add(insertDaleTopP)
+                        insertDalePoint.theTime = kWidth
+                        insertDalePoint.Height = kHeight
+                        DaleTopPoints.Add(insertDalePoint)
                     ElseIf kHeight = thePreCheckImageCloned.Height - 1 AndAlso thePreCheckImageCloned.GetPixel(kWidth, kHeight).R = 0 Then
-                        insertDaleTopP.theTime = kWidth
-                        insertDaleTopP.Height = kHeight
-                        DaleBotPoints.Add(insertDaleTopP)
+                        insertDalePoint.theTime = kWidth
+                        insertDalePoint.Height = kHeight
+                        DaleBotPoints.Add(insertDalePoint)
                     ElseIf kHeight > 0 AndAlso (thePreCheckImageCloned.GetPixel(kWidth, kHeight).R = 255 AndAlso thePreCheckImageCloned.GetPixel(kWidth, kHeight - 1).R = 0) Then
                         ' The flags are reset for every edge pixel so that no result carries over
                         ' from the previous one.
@@ -100,8 +96,8 @@ Partial Public Class FormMain
                         TopRightFinished = False
                         TopLeftNoDale = False
                         TopRightNoDale = False
-                        BotEnd = False
-                        TopEnd = False
+                        RightEnd = False
+                        LeftEnd = False
                         For lastI = kWidth - 1 To 0 Step -1
                             If thePreCheckImageCloned.GetPixel(lastI, kHeight - 1).R = 255 Then
                                 TopLeftFinished = True
@@ -110,11 +106,11 @@ Partial Public Class FormMain
                                 TopLeftNoDale = True
                                 Exit For
                             End If
-                            ' TopEnd and BotEnd are set only when a scan reaches the image edge
+                            ' LeftEnd and RightEnd are set only when a scan reaches the image edge
                             ' without deciding. An undecided edge then counts with the other
                             ' side's result.
                             If lastI = 0 Then
-                                TopEnd = True
+                                LeftEnd = True
                             End If
                         Next
                         For nextI = kWidth + 1 To thePreCheckImageCloned.Width - 1
@@ -126,17 +122,17 @@ Partial Public Class FormMain
                                 Exit For
                             End If
                             If nextI = thePreCheckImageCloned.Width - 1 Then
-                                BotEnd = True
+                                RightEnd = True
                             End If
                         Next
-                        If (TopLeftFinished AndAlso TopRightFinished) Or (BotEnd AndAlso TopLeftFinished) Or (TopEnd AndAlso TopRightFinished) Then
-                            insertDaleTopP.theTime = kWidth
-                            insertDaleTopP.Height = kHeight
-                            DaleBotPoints.Add(insertDaleTopP)
-                        ElseIf (TopLeftNoDale AndAlso TopRightNoDale) Or (TopEnd AndAlso TopRightNoDale) Or (BotEnd AndAlso TopLeftNoDale) Then
-                            insertDaleTopP.theTime = kWidth
-                            insertDaleTopP.Height = kHeight
-                            DaleTopPoints.Add(insertDaleTopP)
+                        If (TopLeftFinished AndAlso TopRightFinished) Or (RightEnd AndAlso TopLeftFinished) Or (LeftEnd AndAlso TopRightFinished) Then
+                            insertDalePoint.theTime = kWidth
+                            insertDalePoint.Height = kHeight
+                            DaleBotPoints.Add(insertDalePoint)
+                        ElseIf (TopLeftNoDale AndAlso TopRightNoDale) Or (LeftEnd AndAlso TopRightNoDale) Or (RightEnd AndAlso TopLeftNoDale) Then
+                            insertDalePoint.theTime = kWidth
+                            insertDalePoint.Height = kHeight
+                            DaleTopPoints.Add(insertDalePoint)
                         End If
                     End If
                 Next
@@ -151,13 +147,13 @@ Partial Public Class FormMain
                 TopRightFinished = False
                 TopRightNoDale = False
                 If kHeight = 0 AndAlso thePreCheckImageCloned.GetPixel(0, kHeight).R = 255 Then
-                    insertDaleTopP.theTime = 0
-                    insertDaleTopP.Height = kHeight
-                    DaleTopPoints.Add(insertDaleTopP)
+                    insertDalePoint.theTime = 0
+                    insertDalePoint.Height = kHeight
+                    DaleTopPoints.Add(insertDalePoint)
                 ElseIf kHeight = thePreCheckImageCloned.Height - 1 AndAlso thePreCheckImageCloned.GetPixel(0, kHeight).R = 0 Then
-                    insertDaleTopP.theTime = 0
-                    insertDaleTopP.Height = kHeight
-                    DaleBotPoints.Add(insertDaleTopP)
+                    insertDalePoint.theTime = 0
+                    insertDalePoint.Height = kHeight
+                    DaleBotPoints.Add(insertDalePoint)
                 ElseIf kHeight > 0 AndAlso (thePreCheckImageCloned.GetPixel(0, kHeight).R = 255 And thePreCheckImageCloned.GetPixel(0, kHeight - 1).R = 0) Then
                     For nextI = 1 To thePreCheckImageCloned.Width - 1
                         If thePreCheckImageCloned.GetPixel(nextI, kHeight - 1).R = 255 Then
@@ -173,13 +169,13 @@ Partial Public Class FormMain
                         End If
                     Next
                     If TopRightFinished Then
-                        insertDaleTopP.theTime = 0
-                        insertDaleTopP.Height = kHeight
-                        DaleBotPoints.Add(insertDaleTopP)
+                        insertDalePoint.theTime = 0
+                        insertDalePoint.Height = kHeight
+                        DaleBotPoints.Add(insertDalePoint)
                     Else
-                        insertDaleTopP.theTime = 0
-                        insertDaleTopP.Height = kHeight
-                        DaleTopPoints.Add(insertDaleTopP)
+                        insertDalePoint.theTime = 0
+                        insertDalePoint.Height = kHeight
+                        DaleTopPoints.Add(insertDalePoint)
                     End If
                 End If
                 ' The edge passes share the TopRight flags, so they are reset before the
@@ -187,13 +183,13 @@ Partial Public Class FormMain
                 TopRightFinished = False
                 TopRightNoDale = False
                 If kHeight = 0 AndAlso thePreCheckImageCloned.GetPixel(thePreCheckImageCloned.Width - 1, kHeight).R = 255 Then
-                    insertDaleTopP.theTime = thePreCheckImageCloned.Width - 1
-                    insertDaleTopP.Height = kHeight
-                    DaleTopPoints.Add(insertDaleTopP)
+                    insertDalePoint.theTime = thePreCheckImageCloned.Width - 1
+                    insertDalePoint.Height = kHeight
+                    DaleTopPoints.Add(insertDalePoint)
                 ElseIf kHeight = thePreCheckImageCloned.Height - 1 AndAlso thePreCheckImageCloned.GetPixel(thePreCheckImageCloned.Width - 1, kHeight).R = 0 Then
-                    insertDaleTopP.theTime = thePreCheckImageCloned.Width - 1
-                    insertDaleTopP.Height = kHeight
-                    DaleBotPoints.Add(insertDaleTopP)
+                    insertDalePoint.theTime = thePreCheckImageCloned.Width - 1
+                    insertDalePoint.Height = kHeight
+                    DaleBotPoints.Add(insertDalePoint)
                 ElseIf kHeight > 0 AndAlso (thePreCheckImageCloned.GetPixel(thePreCheckImageCloned.Width - 1, kHeight).R = 255 And thePreCheckImageCloned.GetPixel(thePreCheckImageCloned.Width - 1, kHeight - 1).R = 0) Then
                     For nextI = thePreCheckImageCloned.Width - 2 To 0 Step -1
                         If thePreCheckImageCloned.GetPixel(nextI, kHeight - 1).R = 255 Then
@@ -209,20 +205,20 @@ Partial Public Class FormMain
                         End If
                     Next
                     If TopRightFinished Then
-                        insertDaleTopP.theTime = thePreCheckImageCloned.Width - 1
-                        insertDaleTopP.Height = kHeight
-                        DaleBotPoints.Add(insertDaleTopP)
+                        insertDalePoint.theTime = thePreCheckImageCloned.Width - 1
+                        insertDalePoint.Height = kHeight
+                        DaleBotPoints.Add(insertDalePoint)
                     Else
-                        insertDaleTopP.theTime = thePreCheckImageCloned.Width - 1
-                        insertDaleTopP.Height = kHeight
-                        DaleTopPoints.Add(insertDaleTopP)
+                        insertDalePoint.theTime = thePreCheckImageCloned.Width - 1
+                        insertDalePoint.Height = kHeight
+                        DaleTopPoints.Add(insertDalePoint)
                     End If
                 End If
             Next
 
             '========================================下面两steping是要去掉密集点===============================================
-            Dim DaleTopTemp As New ArrayList
-            DaleTopTemp.Add(DaleBotPoints(0))
+            Dim DaleBotTemp As New ArrayList
+            DaleBotTemp.Add(DaleBotPoints(0))
             For kWidth = 1 To DaleBotPoints.Count - 2
                 Dim LeftRemoved As Boolean = False
                 Dim RightRemoved As Boolean = False
@@ -233,13 +229,13 @@ Partial Public Class FormMain
                     RightRemoved = True
                 End If
                 If Not (LeftRemoved AndAlso RightRemoved) Then
-                    DaleTopTemp.Add(DaleBotPoints(kWidth))
+                    DaleBotTemp.Add(DaleBotPoints(kWidth))
                 End If
             Next
-            DaleTopTemp.Add(DaleBotPoints(DaleBotPoints.Count - 1))
-            DaleBotPoints = DaleTopTemp
-            Dim DaleBotTemp As New ArrayList
-            DaleBotTemp.Add(DaleTopPoints(0))
+            DaleBotTemp.Add(DaleBotPoints(DaleBotPoints.Count - 1))
+            DaleBotPoints = DaleBotTemp
+            Dim DaleTopTemp As New ArrayList
+            DaleTopTemp.Add(DaleTopPoints(0))
             For kWidth = 1 To DaleTopPoints.Count - 2
                 Dim LeftRemoved As Boolean = False
                 Dim RightRemoved As Boolean = False
@@ -250,11 +246,11 @@ Partial Public Class FormMain
                     RightRemoved = True
                 End If
                 If Not (LeftRemoved AndAlso RightRemoved) Then
-                    DaleBotTemp.Add(DaleTopPoints(kWidth))
+                    DaleTopTemp.Add(DaleTopPoints(kWidth))
                 End If
             Next
-            DaleBotTemp.Add(DaleTopPoints(DaleTopPoints.Count - 1))
-            DaleTopPoints = DaleBotTemp
+            DaleTopTemp.Add(DaleTopPoints(DaleTopPoints.Count - 1))
+            DaleTopPoints = DaleTopTemp
             '把顶部处理为DaleBot,不包括左右边缘和问题点
             Dim DaleBotTempATemp As New ArrayList
             Dim cBotPoint As struAudioDale
@@ -312,16 +308,16 @@ Partial Public Class FormMain
             ' Index 0 throws if the filtering removed every bottom point.
             DaleBotTempC.Add(DaleBotPoints(0))
             For kWidth = 1 To DaleBotPoints.Count - 1
-                Dim AdaleBotPoint As struAudioDale = DaleBotPoints(kWidth - 1)
-                Dim ADaleBottomPoint As struAudioDale = DaleBotPoints(kWidth)
+                Dim prevBotPoint As struAudioDale = DaleBotPoints(kWidth - 1)
+                Dim thisBotPoint As struAudioDale = DaleBotPoints(kWidth)
                 ' Consecutive bottom points between the same two top points are merged into one at
                 ' their midpoint. Example: 110 and 116, both between 100 and 130, become 113.
-                If AdaleBotPoint.theTime - AdaleBotPoint.LeftTime = ADaleBottomPoint.theTime - ADaleBottomPoint.LeftTime AndAlso
-                    AdaleBotPoint.theTime + AdaleBotPoint.RightTime = ADaleBottomPoint.theTime + ADaleBottomPoint.RightTime Then
+                If prevBotPoint.theTime - prevBotPoint.LeftTime = thisBotPoint.theTime - thisBotPoint.LeftTime AndAlso
+                    prevBotPoint.theTime + prevBotPoint.RightTime = thisBotPoint.theTime + thisBotPoint.RightTime Then
                     DaleBotTempC.RemoveAt(DaleBotTempC.Count - 1)
-                    ADaleBottomPoint.theTime = (AdaleBotPoint.theTime + ADaleBottomPoint.theTime) / 2
+                    thisBotPoint.theTime = (prevBotPoint.theTime + thisBotPoint.theTime) / 2
                 End If
-                DaleBotTempC.Add(ADaleBottomPoint)
+                DaleBotTempC.Add(thisBotPoint)
             Next
             DaleBotPoints = DaleBotTempC
             '====================================================================================
@@ -430,14 +426,13 @@ Partial Public Class FormMain
                     Exit While
                 End If
             End While
-            Dim AmounBest As Single
-            Dim BtmThreshold As Integer = Convert.ToDouble(Math.Truncate(9D)) / TimeScale
+            Dim lastBotIndex As Single
             Dim DaleBotPointsF As New ArrayList
-            AmounBest = DaleBotPointsA.Length - 1
+            lastBotIndex = DaleBotPointsA.Length - 1
             ' The bar is the SplitAmount at index Fix((Length - 1) / 6) in the theMaxLong order.
             ' Example: 13 points use index 2. Every point scoring at least that value is kept, so
             ' the kept count is not fixed.
-            tempPoint = DaleBotPointsA(CInt(Fix(AmounBest / 6)))
+            tempPoint = DaleBotPointsA(CInt(Fix(lastBotIndex / 6)))
             For kSplit = 0 To DaleBotPointsA.Length - 1
                 If DaleBotPointsA(kSplit).SplitAmount >= tempPoint.SplitAmount Then
                     DaleBotPointsA(kSplit).SplitPointReal = True
@@ -571,25 +566,25 @@ Partial Public Class FormMain
 
             For kSplit = 1 To DaleBotPointsMAX
                 If DaleBotPointsDESC(kSplit).thePiceLongReal > 0 Then
-                    Dim StringaCount As String
+                    Dim pieceCountStr As String
                     ' The piece number is padded to two digits. Example: window 3, piece 7 gives
                     ' "307". Piece 100 and above gives three digits.
                     If pieceCount < 10 Then
-                        StringaCount = "0" + pieceCount.ToString
+                        pieceCountStr = "0" + pieceCount.ToString
                     Else
-                        StringaCount = pieceCount.ToString
+                        pieceCountStr = pieceCount.ToString
                     End If
                     ' Each piece runs from its cut point back by its length, so it starts at an
                     ' earlier kept cut point.
-                    SplitAudioWithFfmpeg(Application.StartupPath + ResourceStrings.StringDecoder.KX0HrYNeb(2520), Trim(tbxWav.Text), DaleBotPointsDESC(kSplit).theTimeReal - DaleBotPointsDESC(kSplit).thePiceLongReal, DaleBotPointsDESC(kSplit).thePiceLongReal, Trim(tbxWav.Text) & ResourceStrings.StringDecoder.KX0HrYNeb(5308) & aCount & StringaCount & ResourceStrings.StringDecoder.KX0HrYNeb(4486), EORend, False)
+                    SplitAudioWithFfmpeg(Application.StartupPath + ResourceStrings.StringDecoder.KX0HrYNeb(2520), Trim(tbxWav.Text), DaleBotPointsDESC(kSplit).theTimeReal - DaleBotPointsDESC(kSplit).thePiceLongReal, DaleBotPointsDESC(kSplit).thePiceLongReal, Trim(tbxWav.Text) & ResourceStrings.StringDecoder.KX0HrYNeb(5308) & aCount & pieceCountStr & ResourceStrings.StringDecoder.KX0HrYNeb(4486), EORend, False)
                     ' The text file holds "start;length" in seconds, written with the current
                     ' culture's number format.
                     Dim strTimeDuration As String = (DaleBotPointsDESC(kSplit).theTimeReal - DaleBotPointsDESC(kSplit).thePiceLongReal).ToString + ";" + DaleBotPointsDESC(kSplit).thePiceLongReal.ToString
-                    File.WriteAllText(Trim(tbxWav.Text) & ResourceStrings.StringDecoder.KX0HrYNeb(5308) & aCount & StringaCount & ".txt", strTimeDuration)
+                    File.WriteAllText(Trim(tbxWav.Text) & ResourceStrings.StringDecoder.KX0HrYNeb(5308) & aCount & pieceCountStr & ".txt", strTimeDuration)
                     ' This stage fills at most half of the bar. Example: 300 s into 600 s gives
                     ' 25.
                     pgbProcessing.Value = DaleBotPointsDESC(kSplit).theTimeReal / AudioLong * 50
-                    tbxProcessing.Text = "正在处理：pice_" & aCount & StringaCount
+                    tbxProcessing.Text = "正在处理：pice_" & aCount & pieceCountStr
                     pieceCount += 1
 
                 End If

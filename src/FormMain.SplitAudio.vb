@@ -215,17 +215,12 @@ Partial Public Class FormMain
             ' written beside the input as <input>_Time<n>_LINK.m4a.
             Dim totleDur As Single = GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath + "\FFMPEG.EXE", tbxWav.Text)
 
-            Dim theAllTitleText As String = "" ''用来存储整篇标题的文本
             Dim theNum As Integer = 0
             Dim LongPice As Double = 55
 
             ' One title span is 55 / 3, about 18.33 s.
-            Dim singleTitleTime As Single = 55 / 3
+            Dim singleTitleTime As Single = LongPice / 3
 
-            Dim baiduCharsMax As Integer = 60 * 30 '30min
-            Dim fengeSecond As Integer = 240
-
-            Dim baiduPiceTimeCount As Double = LongPice / baiduCharsMax
             Dim hasSplit As Double = 0
 
             Dim theFinal As Boolean = False
@@ -262,17 +257,16 @@ Partial Public Class FormMain
                     ' probe.
                     SplitAudioWithFfmpeg(Application.StartupPath + "\FFMPEG.EXE", Trim(tbxWav.Text),
                                          hasSplit + singleTitleTime * 2, singleTitleTime, tbxWav.Text + "_Time" + theNum.ToString + "_.m4a", theFinal, False)
-                    baiduCharsMax = baiduCharsMax / 3
 
                     Dim longestTime As Single = getMaxSplitTime(tbxWav.Text + "_Time" + theNum.ToString + "_.m4a", Application.StartupPath + "\waste.m4a", tbxWav.Text + "_Time")
 
                     ' The delete is retried every 0.1 s with no limit, so the loop ends only once
                     ' the probe file can be deleted.
-                    Dim tryCount = False
-                    While tryCount = False
+                    Dim theDeleted = False
+                    While theDeleted = False
                         Try
                             File.Delete(tbxWav.Text + "_Time" + theNum.ToString + "_.m4a") '需要删除临时文件，不然标记一多就看不过来了
-                            tryCount = True
+                            theDeleted = True
                         Catch ex As Exception
                             fl_Time.Waiting(1)
                         End Try

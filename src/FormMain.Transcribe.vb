@@ -18,11 +18,11 @@ Partial Public Class FormMain
             tbxProcessing.Text = "Voice to Text Converting..."
         End If
 
-        Dim thSub_Parent As System.Threading.Thread
+        Dim theShowTextThread As System.Threading.Thread
         ' InvokeShowText runs on its own thread alongside the upload loop; theTd_PiceToText_State
         ' is set to 2 only after the combined document is written.
-        thSub_Parent = New System.Threading.Thread(AddressOf InvokeShowText)
-        thSub_Parent.Start()
+        theShowTextThread = New System.Threading.Thread(AddressOf InvokeShowText)
+        theShowTextThread.Start()
 
         Dim stw As StreamWriter
 
@@ -34,12 +34,12 @@ Partial Public Class FormMain
             '这一段向服务器中传送wav音频文件,传的是WAV分段文件
             Dim client As RestClient
             Dim request As IRestRequest
-            Dim xf As Boolean = False
+            Dim theConverted As Boolean = False
             Dim theUploads As Integer = 0
-            ' xf becomes True only after a transcript is parsed; a polling timeout leaves it
-            ' False, so the same segment is uploaded again, three times at most; then the run
+            ' theConverted becomes True only after a transcript is parsed; a polling timeout leaves
+            ' it False, so the same segment is uploaded again, three times at most; then the run
             ' ends as a failed conversion and the segment's audio stays for the next one.
-            While xf = False
+            While theConverted = False
                 theUploads += 1
                 If theUploads > 3 Then
                     If cbxUILanguage.Checked = True Then
@@ -74,75 +74,70 @@ Partial Public Class FormMain
                     Dim atTime As Integer = 0
                     ' Polls every 3 seconds and gives up once more than 60 seconds have been
                     ' counted, which is about 21 polls.
-                    While xf = False
+                    While theConverted = False
                         res = client.Execute(request)
                         theRtn = res.Content
                         If theRtn <> "没有" Then
-                            Dim foTn As New StreamReader(Microsoft.VisualBasic.Left(theWavfn, theWavfn.Length - 4) & ".txt")
-                            ' The .time file holds the segment's start in seconds, and it is added
+                            Dim theStartReader As New StreamReader(Microsoft.VisualBasic.Left(theWavfn, theWavfn.Length - 4) & ".txt")
+                            ' The .txt file holds the segment's start in seconds, and it is added
                             ' to every word time so the times run across the whole recording.
-                            Dim theA_SecTime As Single = foTn.ReadToEnd
-                            foTn.Close()
+                            Dim thePieceStart As Single = theStartReader.ReadToEnd
+                            theStartReader.Close()
 
-                            Dim theTranStre As String = theRtn
                             Dim stw3 As New StreamWriter(IO.Path.Combine(IO.Path.GetTempPath(), "TranWav" & i & ".txt"))
-                            stw3.Write(theTranStre)
+                            stw3.Write(theRtn)
                             stw3.Close()
-
-                            Dim fiu As Integer = 0
-                            fiu = fiu + 1
 
                             '这一段把时间占位到语音识别后的词句上
                             Dim atWordS As ArrayList
                             ' The piece before the first success marker holds no words, which is
                             ' why the loop below starts at 1.
-                            atWordS = Publics.Split_With_Str(theTranStre, """err_msg"":" & Chr(34) & "success." & Chr(34) & ",""sn""")
+                            atWordS = Publics.Split_With_Str(theRtn, """err_msg"":" & Chr(34) & "success." & Chr(34) & ",""sn""")
                             Dim theFileName As String = Microsoft.VisualBasic.Left(theWavfn, theWavfn.Length - 4)
 
-                            Dim theStrst(0) As struWord
+                            Dim theWords(0) As struWord
                             For kp As Integer = 1 To atWordS.Count - 1
-                                Dim theStrw As String = atWordS.Item(kp)
+                                Dim thePart As String = atWordS.Item(kp)
                                 Dim rt4 As New Regex("result.\[" & Chr(34) & ".+")
                                 Dim m4 As MatchCollection
-                                m4 = rt4.Matches(theStrw)
+                                m4 = rt4.Matches(thePart)
 
                                 ' Raw times are in hundredths of a second; this value closes the
                                 ' last word of the piece.
-                                Dim atTots As Integer = Int(fl_String.GetAfter(m4.Item(0).Value, "startl"))
+                                Dim thePieceEnd As Integer = Int(fl_String.GetAfter(m4.Item(0).Value, "startl"))
 
                                 Dim rt As New Regex("startl\d+")
                                 Dim m As MatchCollection
-                                m = rt.Matches(theStrw)
+                                m = rt.Matches(thePart)
 
-                                Dim theWordSt As New ArrayList()
-                                theWordSt = fl_String.getBetweens(theStrw, ".", Chr(34))
+                                Dim theWordSt As ArrayList = fl_String.getBetweens(thePart, ".", Chr(34))
 
                                 If theWordSt.Count > 0 Then
-                                    Dim ot As Integer = theStrst.Length
+                                    Dim theFirstSlot As Integer = theWords.Length
                                     ' The array starts with one empty slot, so the first batch of
                                     ' words overwrites slot 0 instead of following it. For
                                     ' example, 3 words give slots 0–2, and 2 more then give slots
                                     ' 3–4; a first batch of one word fills slot 0.
-                                    If ot = 1 AndAlso theStrst(0).Word Is Nothing Then
-                                        ot = 0
+                                    If theFirstSlot = 1 AndAlso theWords(0).Word Is Nothing Then
+                                        theFirstSlot = 0
                                     End If
-                                    ReDim Preserve theStrst(ot + theWordSt.Count - 1)
+                                    ReDim Preserve theWords(theFirstSlot + theWordSt.Count - 1)
                                     For ij As Integer = 0 To theWordSt.Count - 1
-                                        Dim theWd As struWord
-                                        theWd.Word = vbTab & theWordSt.Item(ij)
+                                        Dim theWord As struWord
+                                        theWord.Word = vbTab & theWordSt.Item(ij)
                                         ' Match 0 (the piece's end) is skipped, so word ij takes its
                                         ' time from match ij+1. For example, 250 with a 12.5 s offset gives
                                         ' 15.0 s.
-                                        theWd.StartTime = CSng(Int(fl_String.GetAfter(m.Item(ij + 1).Value, "startl"))) / 100 + theA_SecTime
+                                        theWord.StartTime = CSng(Int(fl_String.GetAfter(m.Item(ij + 1).Value, "startl"))) / 100 + thePieceStart
 
                                         ' A word ends where the next word starts.
                                         If ij < theWordSt.Count - 1 Then
-                                            theWd.EndTime = CSng(Int(fl_String.GetAfter(m.Item(ij + 2).Value, "startl"))) / 100 + theA_SecTime
+                                            theWord.EndTime = CSng(Int(fl_String.GetAfter(m.Item(ij + 2).Value, "startl"))) / 100 + thePieceStart
                                         Else
-                                            theWd.EndTime = atTots / 100.0F + theA_SecTime
+                                            theWord.EndTime = thePieceEnd / 100.0F + thePieceStart
                                         End If
 
-                                        theStrst(ot + ij) = theWd
+                                        theWords(theFirstSlot + ij) = theWord
                                     Next ij
                                 End If
                             Next kp
@@ -161,23 +156,23 @@ Partial Public Class FormMain
                             End While
 
 
-                            For pi As Integer = 0 To theStrst.Length - 1
+                            For pi As Integer = 0 To theWords.Length - 1
                                 ' Word 0 is written as parsed. A later word whose start is zero or
                                 ' before the previous end is moved to the previous end.
                                 If pi > 0 Then
-                                    If theStrst(pi).StartTime = 0 Then
-                                        theStrst(pi).StartTime = theStrst(pi - 1).EndTime
+                                    If theWords(pi).StartTime = 0 Then
+                                        theWords(pi).StartTime = theWords(pi - 1).EndTime
                                     End If
-                                    If theStrst(pi).StartTime < theStrst(pi - 1).EndTime Then
-                                        theStrst(pi).StartTime = theStrst(pi - 1).EndTime
+                                    If theWords(pi).StartTime < theWords(pi - 1).EndTime Then
+                                        theWords(pi).StartTime = theWords(pi - 1).EndTime
                                     End If
 
-                                    Dim orPID1 As Integer = InStr(theStrst(pi).Word, theProduct)
-                                    Dim orPID2 As Integer = InStr(theStrst(pi).Word, theProductUrl)
-                                    Dim orPID3 As Integer = InStr(theStrst(pi).Word, theProductRealUrl)
-                                    Dim orPID4 As Integer = InStr(theStrst(pi).Word, thePorductUrlsHead)
-                                    Dim orPID5 As Integer = InStr(theStrst(pi).Word, theWentiUrl)
-                                    Dim orPID6 As Integer = InStr(theStrst(pi).Word, theAddInfoUrl)
+                                    Dim orPID1 As Integer = InStr(theWords(pi).Word, theProduct)
+                                    Dim orPID2 As Integer = InStr(theWords(pi).Word, theProductUrl)
+                                    Dim orPID3 As Integer = InStr(theWords(pi).Word, theProductRealUrl)
+                                    Dim orPID4 As Integer = InStr(theWords(pi).Word, thePorductUrlsHead)
+                                    Dim orPID5 As Integer = InStr(theWords(pi).Word, theWentiUrl)
+                                    Dim orPID6 As Integer = InStr(theWords(pi).Word, theAddInfoUrl)
 
                                     ' Ordinary words get at least 0.2 s. Words that contain one of
                                     ' these strings are only kept from ending before they start;
@@ -185,25 +180,25 @@ Partial Public Class FormMain
                                     If orPID1 = 0 AndAlso
                                        orPID3 = 0 AndAlso orPID5 = 0 AndAlso
                                        orPID2 = 0 AndAlso orPID4 = 0 AndAlso orPID6 = 0 Then
-                                        If theStrst(pi).EndTime <= theStrst(pi).StartTime Then
-                                            theStrst(pi).EndTime = theStrst(pi).StartTime + 0.2
+                                        If theWords(pi).EndTime <= theWords(pi).StartTime Then
+                                            theWords(pi).EndTime = theWords(pi).StartTime + 0.2
                                         End If
                                     Else
-                                        If theStrst(pi).EndTime < theStrst(pi).StartTime Then
-                                            theStrst(pi).EndTime = theStrst(pi).StartTime
+                                        If theWords(pi).EndTime < theWords(pi).StartTime Then
+                                            theWords(pi).EndTime = theWords(pi).StartTime
                                         End If
                                     End If
                                 End If
 
                                 ' Three lines per word: start, tab-prefixed word, end. Readers
                                 ' pick out word lines by the tab.
-                                stw2.WriteLine(theStrst(pi).StartTime)
-                                stw2.WriteLine(theStrst(pi).Word)
-                                stw2.WriteLine(theStrst(pi).EndTime)
+                                stw2.WriteLine(theWords(pi).StartTime)
+                                stw2.WriteLine(theWords(pi).Word)
+                                stw2.WriteLine(theWords(pi).EndTime)
                             Next pi
                             stw2.Close()
 
-                            xf = True
+                            theConverted = True
                         Else
                             fl_Time.WaitingSeconds(3)
                             atTime = atTime + 3
@@ -257,37 +252,33 @@ Partial Public Class FormMain
 
         Next i
 
-        If cbxUILanguage.Checked = True Then
-            stw = New StreamWriter(Trim(tbxTextTras.Text))
-        Else
-            stw = New StreamWriter(Trim(tbxTextTras.Text))
-        End If
-        Dim theXMLFi() As String = IO.Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*_LINK.procestext")
+        stw = New StreamWriter(Trim(tbxTextTras.Text))
+        Dim theWordFiles() As String = IO.Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*_LINK.procestext")
 
-        For [iS] As Integer = 0 To theXMLFi.Length - 1
-            ' Files are opened by index, not from theXMLFi, so the combined text follows segment
+        For [iS] As Integer = 0 To theWordFiles.Length - 1
+            ' Files are opened by index, not from theWordFiles, so the combined text follows segment
             ' order 0, 1, 2, …
             Dim stw2 As New StreamReader(Trim(tbxWav.Text) & "_Time" & CStr([iS]) & "_LINK.procestext")
-            Dim stwX As String = ""
+            Dim theText As String = ""
             While 1 = 1
-                Dim stwc As String = stw2.ReadLine
+                Dim theLine As String = stw2.ReadLine
                 ' Only word lines contribute, with the leading tab removed. InStr returns 0 for
                 ' Nothing, so reaching end of file falls through to the exit check.
-                If InStr(stwc, vbTab) > 0 Then
-                    stwX = stwX & Microsoft.VisualBasic.Right(stwc, stwc.Length - 1)
+                If InStr(theLine, vbTab) > 0 Then
+                    theText = theText & Microsoft.VisualBasic.Right(theLine, theLine.Length - 1)
                 Else
-                    If stwc Is Nothing Then
+                    If theLine Is Nothing Then
                         Exit While
                     End If
                 End If
             End While
             stw2.Close()
-            stw.Write(stwX)
+            stw.Write(theText)
         Next [iS]
         stw.Close()
 
-        Dim ThefilePath As String = "explorer.exe /select," & Chr(34) & Trim(tbxTextTras.Text) & Chr(34) '显示转换后的文件内容
-        Shell(ThefilePath, AppWinStyle.NormalFocus)
+        Dim theExplorerCommand As String = "explorer.exe /select," & Chr(34) & Trim(tbxTextTras.Text) & Chr(34) '显示转换后的文件内容
+        Shell(theExplorerCommand, AppWinStyle.NormalFocus)
 
         ' This ends showText's loops, so it must come after everything that showText reads has
         ' been written.
@@ -310,15 +301,15 @@ Partial Public Class FormMain
     End Function
 
     Public Function showText()
-        Dim FocusTop5 As Boolean = False
+        Dim theStartShown As Boolean = False
         ' Every pass rereads all .procestext files from the start, because files may still be
         ' growing.
         While Not theTd_PiceToText_State = 2
-            Dim theVaicoFiles = IO.Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*_LINK.procestext")
+            Dim theWordFiles = IO.Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*_LINK.procestext")
             ' The start message appears once, at the first pass that finds any .procestext file.
-            If FocusTop5 = False Then
-                If theVaicoFiles.Length > 0 Then
-                    FocusTop5 = True
+            If theStartShown = False Then
+                If theWordFiles.Length > 0 Then
+                    theStartShown = True
                     If cbxUILanguage.Checked = True Then
                         tbxProcessing.Text = "开始生成语音文字...请在'文字'查看"
                     Else
@@ -327,12 +318,12 @@ Partial Public Class FormMain
                     fl_Time.WaitingSeconds(2)
                 End If
             End If
-            For iky As Integer = 0 To theVaicoFiles.Length - 1
+            For iky As Integer = 0 To theWordFiles.Length - 1
                 While Not theTd_PiceToText_State = 2
 
                     Try
-                        Dim sw As New StreamReader(theVaicoFiles(iky))
-                        Dim FocuContent As String = ""
+                        Dim sw As New StreamReader(theWordFiles(iky))
+                        Dim theShownText As String = ""
                         While Not theTd_PiceToText_State = 2
                             Dim theStr As String = sw.ReadLine
                             Dim orPID1 As Integer = 0, orPID2 As Integer = 0, orPID3 As Integer = 0
@@ -348,7 +339,7 @@ Partial Public Class FormMain
                             If InStr(theStr, vbTab) > 0 AndAlso orPID1 = 0 AndAlso
                                orPID2 = 0 AndAlso orPID3 = 0 AndAlso
                                orPID4 = 0 AndAlso orPID5 = 0 AndAlso orPID6 = 0 Then
-                                FocuContent = FocuContent & Microsoft.VisualBasic.Right(theStr, theStr.Length - 1)
+                                theShownText = theShownText & Microsoft.VisualBasic.Right(theStr, theStr.Length - 1)
                             Else
                                 ' Text is collected until a break word and then shown as one
                                 ' block. The bar steps by one and wraps from 100 back to 50, so it
@@ -356,8 +347,8 @@ Partial Public Class FormMain
                                 If InStr(theStr, vbTab) > 0 AndAlso (orPID1 > 0 Or
                                            orPID2 > 0 Or orPID3 > 0 Or
                                            orPID4 > 0 Or orPID5 > 0 Or orPID6 > 0) Then
-                                    tbxProcessing.Text = FocuContent
-                                    FocuContent = ""
+                                    tbxProcessing.Text = theShownText
+                                    theShownText = ""
 
                                     If pgbProcessing.Value < 100 Then
                                         pgbProcessing.Value = pgbProcessing.Value + 1
