@@ -135,11 +135,11 @@ Partial Public Class FormMain
         swr.Close()
 
         tbxProcessing.Text = "语音识别完成!"
-        Dim setPtTState As New DelegatePiceToTextState(AddressOf Me.setPtTState)
+        Dim theSetState As New DelegatePiceToTextState(AddressOf Me.setPtTState)
 
         ' The state change is marshalled to the UI thread and is reached only when both loops
         ' finish.
-        Me.Invoke(setPtTState, New Object() {2})
+        Me.Invoke(theSetState, New Object() {2})
     End Function
 
     Private Sub TextToTitle2()
@@ -170,14 +170,14 @@ Partial Public Class FormMain
 
                 Dim orderInt As Integer = 0
 
-                Dim wordLineDic As New ArrayList
+                Dim wordLineList As New ArrayList
 
                 For m = 0 To wordFiles.Length - 1
 
                     If wordFiles.Length = 1 Then
                         pgbProcessing.Value = 2
                     Else
-                        pgbProcessing.Value = (m + 0) / wordFiles.Length * 100
+                        pgbProcessing.Value = m / wordFiles.Length * 100
                     End If
 
                     ' Files are opened as <wav>_Time0_LINK.procestext to <wav>_Time<N-1>_LINK.procestext,
@@ -208,36 +208,36 @@ Partial Public Class FormMain
                         ' Each record is three lines: start time, word, end time. A blank line or
                         ' end of file ends reading that file.
                         If Trim(line) <> "" And line IsNot Nothing Then
-                            Dim line1 As struWord
-                            line1.StartTime = line
-                            Dim line2 As String = sr.ReadLine
+                            Dim theWord As struWord
+                            theWord.StartTime = line
+                            Dim theWordLine As String = sr.ReadLine
                             ' The first character of the word line is dropped.
-                            line1.Word = Microsoft.VisualBasic.Right(line2, line2.Length - 1)
-                            line1.EndTime = sr.ReadLine()
+                            theWord.Word = Microsoft.VisualBasic.Right(theWordLine, theWordLine.Length - 1)
+                            theWord.EndTime = sr.ReadLine()
 
 
                             ' A word joins the current line only if the total stays within the
                             ' maximum length and it is not one of the break marks. Example:
                             ' maximum 12, 10 characters buffered, a 3-character word flushes the
                             ' line and starts the next one.
-                            If wordLenght + line1.Word.Length <= CInt(Trim(tbxMaxTitleLeng.Text)) And Trim(line1.Word) <> "，" And Trim(line1.Word) <> "," And Trim(line1.Word) <> "！" And Trim(line1.Word) <> "？" And Trim(line1.Word) <> "?" And Trim(line1.Word) <> "：" Then
-                                wordLenght += line1.Word.Length
-                                wordLineListTemp.Add(line1)
+                            If wordLenght + theWord.Word.Length <= CInt(Trim(tbxMaxTitleLeng.Text)) And Trim(theWord.Word) <> "，" And Trim(theWord.Word) <> "," And Trim(theWord.Word) <> "！" And Trim(theWord.Word) <> "？" And Trim(theWord.Word) <> "?" And Trim(theWord.Word) <> "：" Then
+                                wordLenght += theWord.Word.Length
+                                wordLineListTemp.Add(theWord)
                             Else
                                 ' With nothing buffered, the incoming word is dropped. This
                                 ' happens to a leading break mark or a first word longer than the
                                 ' maximum.
                                 If wordLenght > 0 Then
 
-                                    wordLineDic.Add(joinWords(wordLineListTemp))
+                                    wordLineList.Add(joinWords(wordLineListTemp))
 
                                     wordLineListTemp.Clear()
                                     wordLenght = 0
 
                                     ' Break marks end a line but are never shown in any line.
-                                    If Trim(line1.Word) <> "，" And Trim(line1.Word) <> "," And Trim(line1.Word) <> "！" And Trim(line1.Word) <> "？" And Trim(line1.Word) <> "?" And Trim(line1.Word) <> "：" Then
-                                        wordLineListTemp.Add(line1)
-                                        wordLenght = line1.Word.Length
+                                    If Trim(theWord.Word) <> "，" And Trim(theWord.Word) <> "," And Trim(theWord.Word) <> "！" And Trim(theWord.Word) <> "？" And Trim(theWord.Word) <> "?" And Trim(theWord.Word) <> "：" Then
+                                        wordLineListTemp.Add(theWord)
+                                        wordLenght = theWord.Word.Length
                                     End If
 
                                 End If
@@ -245,7 +245,7 @@ Partial Public Class FormMain
                         Else
                             ' The end of the piece writes the line still buffered, as an
                             ' overflow does.
-                            If wordLenght > 0 Then wordLineDic.Add(joinWords(wordLineListTemp))
+                            If wordLenght > 0 Then wordLineList.Add(joinWords(wordLineListTemp))
                             Exit Do
                         End If
 
@@ -253,13 +253,13 @@ Partial Public Class FormMain
                     sr.Close()
                 Next
 
-                For y = 0 To wordLineDic.Count - 1
-                    Dim wordLine As struWord = wordLineDic.Item(y)
+                For y = 0 To wordLineList.Count - 1
+                    Dim wordLine As struWord = wordLineList.Item(y)
 
-                    Dim wordLine1 As struWord
+                    Dim nextWordLine As struWord
 
-                    If y < wordLineDic.Count - 1 Then
-                        wordLine1 = wordLineDic.Item(y + 1)
+                    If y < wordLineList.Count - 1 Then
+                        nextWordLine = wordLineList.Item(y + 1)
                     End If
 
                     ' 0.2 s is the baseline. A larger setting lengthens the line by the excess but
@@ -267,11 +267,11 @@ Partial Public Class FormMain
                     ' 3.2 gives 3.2; with next start 4.0 it gives 3.3.
                     If CSng(tbxTitleExLong.Text) > 0.2 Then
 
-                        If y < wordLineDic.Count - 1 Then
-                            If wordLine1.StartTime > wordLine.EndTime + (CSng(tbxTitleExLong.Text) - 0.2) Then
+                        If y < wordLineList.Count - 1 Then
+                            If nextWordLine.StartTime > wordLine.EndTime + (CSng(tbxTitleExLong.Text) - 0.2) Then
                                 wordLine.EndTime = wordLine.EndTime + (CSng(tbxTitleExLong.Text) - 0.2)
                             Else
-                                wordLine.EndTime = wordLine1.StartTime
+                                wordLine.EndTime = nextWordLine.StartTime
                             End If
                         Else
                             wordLine.EndTime = wordLine.EndTime + (CSng(tbxTitleExLong.Text) - 0.2)

@@ -157,11 +157,11 @@ Partial Public Class FormMain
             ' The marker is deleted before the rerun so that btnTrans_Click does not skip the
             ' split. File.Delete on a missing file does not throw.
             System.IO.File.Delete(Trim(tbxWav.Text) & "_ISFINISHED.txt")
-            Dim theUUID() As String
+            Dim theOldFiles() As String
             ' Everything the last run wrote beside the audio (<wav>_Time…) is removed first.
-            theUUID = Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*")
-            For i As Integer = 0 To theUUID.Length - 1
-                File.Delete(theUUID(i))
+            theOldFiles = Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*")
+            For i As Integer = 0 To theOldFiles.Length - 1
+                File.Delete(theOldFiles(i))
             Next
             btnTrans_Click(sender, e)
         Catch ex As Exception
@@ -236,32 +236,31 @@ Partial Public Class FormMain
         ' The folder is named without the extension. For example, C:\a\ and song.txt give
         ' C:\a\song\Temp.
         Dim theProjFolder As String = theFilePath & theFileNameNoEx & "\Temp"
-        Dim theProjFile As String = theFileNameNoEx
         If Directory.Exists(theProjFolder) Then
             '判断是否存在样式1的目录结构
-            Dim theBol1 As Boolean = False
-            Dim theBol2 As Boolean = False
+            Dim hasAudioFolder As Boolean = False
+            Dim hasProjFile As Boolean = False
             ' The subfolder name follows the current interface language. A project created
             ' under the other language fails this check and is reported as incomplete.
             If cbxUILanguage.Checked = True Then
                 If Directory.Exists(theProjFolder & "\中文本地化的音频文件") Then
-                    theBol1 = True
+                    hasAudioFolder = True
                 End If
             Else
                 If Directory.Exists(theProjFolder & "\LocalizedAudio") Then
-                    theBol1 = True
+                    hasAudioFolder = True
                 End If
             End If
 
 
             '判断是否存在工程文件
             If File.Exists(theProjFolder & theFileName & ".txt") Then
-                theBol2 = True
+                hasProjFile = True
             End If
 
             ' A project opens only when both the localized audio folder and the project
             ' file exist. Otherwise the chosen file is cleared.
-            If theBol1 = True And theBol2 = True Then
+            If hasAudioFolder = True And hasProjFile = True Then
 
                 openProj()
             Else
@@ -335,13 +334,12 @@ Partial Public Class FormMain
 
             tbxProcessing.Text = ""
             theProcessStep = "提交任务"
-            Dim theBoltextted As Boolean = False
             '判断字幕文件是否存在
             If cbxMode_Auto.Checked = True Then
-                Dim theUUID() As String
+                Dim theWordFiles() As String
                 ' Auto mode needs at least one recognised piece, <wav>_Time<n>_LINK.procestext.
-                theUUID = Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*_LINK.procestext")
-                If theUUID.Length > 0 Then
+                theWordFiles = Directory.GetFiles(IO.Path.GetDirectoryName(Trim(tbxWav.Text)), IO.Path.GetFileName(Trim(tbxWav.Text)) & "_Time*_LINK.procestext")
+                If theWordFiles.Length > 0 Then
 
                     If File.Exists(Trim(tbxTempleteTitleFile.Text)) = True Then
                         If Directory.Exists(Trim(tbxTitleFolder.Text)) = True Then

@@ -135,10 +135,10 @@ Partial Public Class FormMain
                         ' until the length stops changing. For example, four spaces become two,
                         ' then one.
                         Do
-                            Dim theStep00 = ar_Mix_Purify(d).ToString.Length
+                            Dim theLengthBefore = ar_Mix_Purify(d).ToString.Length
                             ar_Mix_Purify(d) = Replace(ar_Mix_Purify(d), "  ", " ")
 
-                            If theStep00 = ar_Mix_Purify(d).ToString.Length Then
+                            If theLengthBefore = ar_Mix_Purify(d).ToString.Length Then
                                 Exit Do
                             End If
                         Loop
@@ -162,12 +162,12 @@ Partial Public Class FormMain
                         ' Same fixed-point loop for doubled "、", which a single Replace pass can
                         ' leave behind.
                         Do
-                            Dim theStep00 = ar_Mix_Purify(d).ToString.Length
+                            Dim theLengthBefore = ar_Mix_Purify(d).ToString.Length
                             ar_Mix_Purify(d) = Replace(ar_Mix_Purify(d), "、、", "、")
-                            Dim theStep01 = ar_Mix_Purify(d).ToString.Length
+                            Dim theLengthAfter = ar_Mix_Purify(d).ToString.Length
 
                             Try
-                                If theStep00 = theStep01 Then
+                                If theLengthBefore = theLengthAfter Then
                                     Exit Do
                                 End If
 
@@ -220,9 +220,9 @@ Partial Public Class FormMain
                     afterFileName = tbxTitleFolder.Text + "\" + instance_Number.ToString + ".text"
 
                     ' Output is always UTF-16, whatever encoding the source text used.
-                    Dim readingStream_after As New System.IO.StreamWriter(afterFileName, False, System.Text.Encoding.Unicode)
-                    readingStream_after.Write(afterFileAll)
-                    readingStream_after.Close()
+                    Dim writingStream_after As New System.IO.StreamWriter(afterFileName, False, System.Text.Encoding.Unicode)
+                    writingStream_after.Write(afterFileAll)
+                    writingStream_after.Close()
 
                     ' The extension chosen here must match the one listed in the timing phase
                     ' below, which also reads a different tag for each mode.
@@ -235,11 +235,7 @@ Partial Public Class FormMain
                     instance_Number = instance_Number + 1
                 End If
 
-                If cbxUILanguage.Checked = True Then
-                    tbxProcessing.Text = "--- Step - 1, 正在将##段落关系表转换为##标题文件，请等待... ---"
-                Else
-                    tbxProcessing.Text = "--- Step - 1, 正在将##段落关系表转换为##标题文件，请等待... ---"
-                End If
+                tbxProcessing.Text = "--- Step - 1, 正在将##段落关系表转换为##标题文件，请等待... ---"
 
                 If ar_Mix_Purify.Count > 1 Then
                     ' The last index gives 100. For example, with 5 entries, d = 2 gives 50. Lists

@@ -55,24 +55,24 @@ Partial Public Class FormMain
                 ' never reaches 100 inside the loop; 100 is set after the output is opened.
                 pgbProcessing.Value = CInt((x / theTd_Track_Files.Length) * 100.0)
 
-                Dim theTd_Track_SrtFiles_Single As New StreamReader(Trim(tbxTitleFolder.Text) & "\" & x & ".tdTitle")
+                Dim theTimeReader As New StreamReader(Trim(tbxTitleFolder.Text) & "\" & x & ".tdTitle")
                 ' The first two lines of a .tdTitle hold the start and end in seconds.
                 ' Implicit conversion to Single throws if either is not numeric.
-                Dim theTitleStart As Single = theTd_Track_SrtFiles_Single.ReadLine()
+                Dim theTitleStart As Single = theTimeReader.ReadLine()
 
-                Dim theTitleEnd As Single = theTd_Track_SrtFiles_Single.ReadLine()
-                theTd_Track_SrtFiles_Single.Close()
+                Dim theTitleEnd As Single = theTimeReader.ReadLine()
+                theTimeReader.Close()
 
                 ' The outer condition ensures exactly one of the two assignments below runs,
                 ' so the path is set before it is used.
-                Dim theTd_Track_All_Result_Part_End As String
+                Dim theTitleTextFile As String
 
                 If rdbPrSc.Checked = True And Strings.Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc" Then
-                    theTd_Track_All_Result_Part_End = Trim(tbxTitleFolder.Text) & "\" & x & ".text"
+                    theTitleTextFile = Trim(tbxTitleFolder.Text) & "\" & x & ".text"
                 End If
 
                 If rdbEdSc.Checked = True And Strings.Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc" Then
-                    theTd_Track_All_Result_Part_End = Trim(tbxTitleFolder.Text) & "\" & x & ".txt"
+                    theTitleTextFile = Trim(tbxTitleFolder.Text) & "\" & x & ".txt"
                 End If
 
 
@@ -80,13 +80,8 @@ Partial Public Class FormMain
                 Dim thePart_To_Replace As String
 
                 thePart_To_Replace = "Dialogue: 3," & fl_String.GetBetween(theTempleteSc_All_Dialogue3, "Dialogue: 3,", ",Default,") & ",Default,"
-                If x > 0 Then
-                    theTd_Track_All_Result_Part = Replace(theTempleteSc_All_Dialogue3, thePart_To_Replace, _
-                                                       "Format: Start, End, Style, Actor, MarginL, MarginR, MarginV, Effect, Text" & vbCr & (10000 + x) & ",,,,,,,,", 1, -1, vbBinaryCompare)
-                Else
-                    theTd_Track_All_Result_Part = Replace(theTempleteSc_All_Dialogue3, thePart_To_Replace, _
-                                                  "Format: Start, End, Style, Actor, MarginL, MarginR, MarginV, Effect, Text" & vbCr & (10000 + x) & ",,,,,,,,", 1, -1, vbBinaryCompare)
-                End If
+                theTd_Track_All_Result_Part = Replace(theTempleteSc_All_Dialogue3, thePart_To_Replace, _
+                                              "Format: Start, End, Style, Actor, MarginL, MarginR, MarginV, Effect, Text" & vbCr & (10000 + x) & ",,,,,,,,", 1, -1, vbBinaryCompare)
 
                 ' Style
                 thePart_To_Replace = "Style: 6," & fl_String.GetBetween(theTd_Track_All_Result_Part, "Style: 6,", ",Arial,140,0,") & ",Arial,140,0,"
@@ -100,21 +95,21 @@ Partial Public Class FormMain
 
 
                 ' Make the Texts: it should be different, some have the others don't, need to search and change with judging.
-                Dim theTextTextFileToReplace As String
+                Dim theTitleName As String
 
 
                 If rdbPrSc.Checked = True And Strings.Right(Trim(tbxTempleteTitleFile.Text), 5) = ".prSc" Then
                     ' Drop the extension. For example, "D:\T\3.text" becomes "D:\T\3".
-                    theTextTextFileToReplace = Strings.Left(theTd_Track_All_Result_Part_End, theTd_Track_All_Result_Part_End.Length - 5)
+                    theTitleName = Strings.Left(theTitleTextFile, theTitleTextFile.Length - 5)
                 ElseIf rdbEdSc.Checked = True And Strings.Right(Trim(tbxTempleteTitleFile.Text), 4) = ".edSc" Then
-                    theTextTextFileToReplace = Strings.Left(theTd_Track_All_Result_Part_End, theTd_Track_All_Result_Part_End.Length - 4)
+                    theTitleName = Strings.Left(theTitleTextFile, theTitleTextFile.Length - 4)
                 End If
 
-                theTextTextFileToReplace = fl_String.GetAfter(theTextTextFileToReplace, "\")
+                theTitleName = fl_String.GetAfter(theTitleName, "\")
 
                 thePart_To_Replace = "[Script Info]" & fl_String.GetBetween(theTempleteSc_All_Dialogue3, "[Script Info]", "Format: Start, End, Style,") & "Format: Start, End, Style,"
                 theTd_Track_All_Result_Part = Replace(theTd_Track_All_Result_Part, thePart_To_Replace, _
-                                         "[Script Info]" & theTextTextFileToReplace & "Format: Start, End, Style,", 1, -1, vbBinaryCompare)
+                                         "[Script Info]" & theTitleName & "Format: Start, End, Style,", 1, -1, vbBinaryCompare)
 
 
                 thePart_To_Replace = "[V4+ Styles]" & fl_String.GetBetween(theTd_Track_All_Result_Part, "[V4+ Styles]", "[Events]") & "[Events]"
@@ -122,18 +117,18 @@ Partial Public Class FormMain
                 ' step after the loop searches for this exact text, so both places must change
                 ' together.
                 theTd_Track_All_Result_Part = Replace(theTd_Track_All_Result_Part, thePart_To_Replace, _
-                                         "Dialogue: 3,<=Segment=>" & theTd_Track_All_Result_Part_End & "[Events]", 1, -1, vbBinaryCompare)
+                                         "Dialogue: 3,<=Segment=>" & theTitleTextFile & "[Events]", 1, -1, vbBinaryCompare)
 
                 ' this part from Start.
-                Dim theDialogueStartEndPart As Single = CSng(fl_String.GetBetween(theTempleteSc_All, "Format: Start, End, Style, Actor, MarginL, MarginR, MarginV, Effect, Text" & vbCr & "Video File: ", vbCr))
+                Dim theRate As Single = CSng(fl_String.GetBetween(theTempleteSc_All, "Format: Start, End, Style, Actor, MarginL, MarginR, MarginV, Effect, Text" & vbCr & "Video File: ", vbCr))
                 'Through functions
-                Dim theFrame As Integer = SiSheWuRu(theTitleStart * theDialogueStartEndPart)
+                Dim theFrame As Integer = SiSheWuRu(theTitleStart * theRate)
                 thePart_To_Replace = "Dialogue: 6," & fl_String.GetBetween(theTd_Track_All_Result_Part, "Dialogue: 6,", ",Arial,140,0,") & ",Arial,140,0,"
                 theTd_Track_All_Result_Part = Replace(theTd_Track_All_Result_Part, thePart_To_Replace, _
                                           "Dialogue: 6," & theFrame & ",Arial,140,0,", 1, -1, vbBinaryCompare)
 
                 'Through functions
-                theFrame = SiSheWuRu(theTitleEnd * theDialogueStartEndPart)
+                theFrame = SiSheWuRu(theTitleEnd * theRate)
                 ' This must run after the start-frame replacement. The first ",Arial,140,0,"
                 ' is then the one just written after the start frame, so the end frame lands
                 ' in the same segment.
@@ -168,8 +163,8 @@ Partial Public Class FormMain
                 ' Duration in frames is the audio length in seconds times the rate, truncated
                 ' by Int. For example, 120.4 s at 25 gives 3010. CSng here needs tbxRate to
                 ' hold a plain number.
-                Dim theVttDuraiton As Integer = Int(GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath & "\Ffmpeg\ffprobe.exe", Trim(tbxWav.Text)) * CSng(Trim(tbxRate.Text)))
-                theTempleteSc_All = Replace(theTempleteSc_All, "Video Duration: 555", theVttDuraiton, 1, -1, vbBinaryCompare)
+                Dim theDurationFrames As Integer = Int(GetAudioDurationByFfmpegEXEinCMD(Application.StartupPath & "\Ffmpeg\ffprobe.exe", Trim(tbxWav.Text)) * CSng(Trim(tbxRate.Text)))
+                theTempleteSc_All = Replace(theTempleteSc_All, "Video Duration: 555", theDurationFrames, 1, -1, vbBinaryCompare)
 
                 ' Make the main VideoFile / rate.
                 theTempleteSc_All = Replace(theTempleteSc_All, "Video File: 24000/1001", getFileName_From_TotalPath((Trim(tbxWav.Text)), "\"), 1, -1, vbBinaryCompare)
@@ -180,28 +175,15 @@ Partial Public Class FormMain
                 theTempleteSc_All = Replace(theTempleteSc_All, thePart_To_Delete, "", 1, -1, vbBinaryCompare)
             End If
 
-            If cbxUILanguage.Checked = True Then
-                If cbxMode_Auto.Checked = True Then
-                    ' Auto mode writes beside tbxWav and manual mode beside tbxTextHand. The
-                    ' language setting does not change the path or the content.
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
-                    objStreamWriter.Write(theTempleteSc_All)
-                    objStreamWriter.Close()
-                Else
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
-                    objStreamWriter.Write(theTempleteSc_All)
-                    objStreamWriter.Close()
-                End If
+            If cbxMode_Auto.Checked = True Then
+                ' Auto mode writes beside tbxWav and manual mode beside tbxTextHand.
+                Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
+                objStreamWriter.Write(theTempleteSc_All)
+                objStreamWriter.Close()
             Else
-                If cbxMode_Auto.Checked = True Then
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
-                    objStreamWriter.Write(theTempleteSc_All)
-                    objStreamWriter.Close()
-                Else
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
-                    objStreamWriter.Write(theTempleteSc_All)
-                    objStreamWriter.Close()
-                End If
+                Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & ".Subtitles From Titles.prSc", False, System.Text.Encoding.UTF8)
+                objStreamWriter.Write(theTempleteSc_All)
+                objStreamWriter.Close()
             End If
 
 
@@ -215,33 +197,33 @@ Partial Public Class FormMain
             Dim theSrtContent As String = ""
 
             ' Key here.
-            Dim theTd_Track_SrtFiles_P_files As String()
-            theTd_Track_SrtFiles_P_files = Directory.GetFiles(Trim(tbxTitleFolder.Text), "*.tdTitle")
+            Dim theTd_Track_Files As String()
+            theTd_Track_Files = Directory.GetFiles(Trim(tbxTitleFolder.Text), "*.tdTitle")
 
-            For x As Integer = 0 To theTd_Track_SrtFiles_P_files.Length - 1
+            For x As Integer = 0 To theTd_Track_Files.Length - 1
 
-                pgbProcessing.Value = CInt((x / theTd_Track_SrtFiles_P_files.Length) * 100.0)
+                pgbProcessing.Value = CInt((x / theTd_Track_Files.Length) * 100.0)
 
                 ' Titles are opened by index, not by the names returned above, so the same 0
                 ' to n-1 numbering rule applies here.
-                Dim theTd_Track_SrtFiles_Single As New StreamReader(Trim(tbxTitleFolder.Text) & "\" & x & ".tdTitle")
+                Dim theTimeReader As New StreamReader(Trim(tbxTitleFolder.Text) & "\" & x & ".tdTitle")
 
-                Dim theTitleStart As Single = theTd_Track_SrtFiles_Single.ReadLine()
+                Dim theTitleStart As Single = theTimeReader.ReadLine()
 
-                Dim theTitleEnd As Single = theTd_Track_SrtFiles_Single.ReadLine()
-                theTd_Track_SrtFiles_Single.Close()
+                Dim theTitleEnd As Single = theTimeReader.ReadLine()
+                theTimeReader.Close()
 
                 'Anyway, just read it one by one.
-                Dim theTd_Track_All_New As String
+                Dim theTitleTextFile As String
                 ' The SRT formats read each title's text from the per-title title file
                 ' "<index>.text" in the title folder, so that file must exist for every index.
-                theTd_Track_All_New = Trim(tbxTitleFolder.Text) & "\" & x & ".text"
-                Dim theTd_Toread As New StreamReader(theTd_Track_All_New)
-                Dim theTd_Tocontent As String = theTd_Toread.ReadToEnd
-                theTd_Toread.Close()
+                theTitleTextFile = Trim(tbxTitleFolder.Text) & "\" & x & ".text"
+                Dim theTextReader As New StreamReader(theTitleTextFile)
+                Dim theTitleText As String = theTextReader.ReadToEnd
+                theTextReader.Close()
 
                 ' Keeps only the text between "[Events]" and the first dialogue entry.
-                theTd_Tocontent = fl_String.GetBetween(theTd_Tocontent, "[Events]", "Dialogue: 6,0000:00:00.01,")
+                theTitleText = fl_String.GetBetween(theTitleText, "[Events]", "Dialogue: 6,0000:00:00.01,")
 
                 'Time Fun.
                 Dim theHour As Integer = Int(theTitleStart / 3600.0F)
@@ -282,34 +264,21 @@ Partial Public Class FormMain
                 Dim theSrtContentTail As String = theHourStr & ":" & theMinuteStr & ":" & theSecStr
 
                 ' One SRT block: a 1-based number, the time line, the text and a blank line.
-                theTextPerTitle = CStr(x + 1) & Environment.NewLine & theSrtContentHead & " --> " & theSrtContentTail & Environment.NewLine & theTd_Tocontent & Environment.NewLine & Environment.NewLine
+                theTextPerTitle = CStr(x + 1) & Environment.NewLine & theSrtContentHead & " --> " & theSrtContentTail & Environment.NewLine & theTitleText & Environment.NewLine & Environment.NewLine
                 theSrtContent = theSrtContent & theTextPerTitle
 
             Next
 
 
             ' Write SrtFile
-            If cbxUILanguage.Checked = True Then
-
-                If cbxMode_Auto.Checked = True Then
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
-                    objStreamWriter.Write(theSrtContent)
-                    objStreamWriter.Close()
-                Else
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
-                    objStreamWriter.Write(theSrtContent)
-                    objStreamWriter.Close()
-                End If
+            If cbxMode_Auto.Checked = True Then
+                Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
+                objStreamWriter.Write(theSrtContent)
+                objStreamWriter.Close()
             Else
-                If cbxMode_Auto.Checked = True Then
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxWav.Text) & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
-                    objStreamWriter.Write(theSrtContent)
-                    objStreamWriter.Close()
-                Else
-                    Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
-                    objStreamWriter.Write(theSrtContent)
-                    objStreamWriter.Close()
-                End If
+                Dim objStreamWriter As New StreamWriter(Trim(tbxTextHand.Text) & ".Subtitles From Titles(Srt).srt", False, System.Text.Encoding.UTF8)
+                objStreamWriter.Write(theSrtContent)
+                objStreamWriter.Close()
             End If
         Else
             ' Sc needs Templete
@@ -340,19 +309,11 @@ Partial Public Class FormMain
 
         '--------------
 
-        If cbxUILanguage.Checked = True Then
-            ' Process.Start opens the path with the program associated with its extension.
-            If cbxMode_Auto.Checked = True Then
-                System.Diagnostics.Process.Start(Trim(tbxWav.Text) & If(rdbPrSc.Checked Or rdbEdSc.Checked, ".Subtitles From Titles.prSc", ".Subtitles From Titles(Srt).srt"))
-            Else
-                System.Diagnostics.Process.Start(Trim(tbxTextHand.Text) & If(rdbPrSc.Checked Or rdbEdSc.Checked, ".Subtitles From Titles.prSc", ".Subtitles From Titles(Srt).srt"))
-            End If
+        ' Process.Start opens the path with the program associated with its extension.
+        If cbxMode_Auto.Checked = True Then
+            System.Diagnostics.Process.Start(Trim(tbxWav.Text) & If(rdbPrSc.Checked Or rdbEdSc.Checked, ".Subtitles From Titles.prSc", ".Subtitles From Titles(Srt).srt"))
         Else
-            If cbxMode_Auto.Checked = True Then
-                System.Diagnostics.Process.Start(Trim(tbxWav.Text) & If(rdbPrSc.Checked Or rdbEdSc.Checked, ".Subtitles From Titles.prSc", ".Subtitles From Titles(Srt).srt"))
-            Else
-                System.Diagnostics.Process.Start(Trim(tbxTextHand.Text) & If(rdbPrSc.Checked Or rdbEdSc.Checked, ".Subtitles From Titles.prSc", ".Subtitles From Titles(Srt).srt"))
-            End If
+            System.Diagnostics.Process.Start(Trim(tbxTextHand.Text) & If(rdbPrSc.Checked Or rdbEdSc.Checked, ".Subtitles From Titles.prSc", ".Subtitles From Titles(Srt).srt"))
         End If
 
 
