@@ -15,15 +15,7 @@ Partial Public Class FormMain
     End Sub
 
     Private Sub cbxMode_Click(sender As Object, e As EventArgs) Handles cbxMode_Auto.Click, cbxMode_Hand.Click
-        If cbxMode_Auto.Checked = True Then
-            tbxTextHand.Text = ""
-
-
-        Else
-
-            tbxTextHand.Text = ""
-
-        End If
+        tbxTextHand.Text = ""
         tbxProcessing.Text = ""
         theProcessStep = theDefStep
         saveProj()

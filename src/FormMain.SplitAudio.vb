@@ -233,8 +233,8 @@ Partial Public Class FormMain
 
             ' InvokeShowSplit runs on its own thread, so the bar keeps moving while the encoder
             ' calls block this one.
-            Dim signUp0 As New Thread(AddressOf InvokeShowSplit)
-            signUp0.Start()
+            Dim theShowSplitThread As New Thread(AddressOf InvokeShowSplit)
+            theShowSplitThread.Start()
 
             While True
 

@@ -10,9 +10,6 @@ Partial Public Class FormMain
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' Any exception in the switch ends it at that step with nothing reported. The texts
-        ' already set and the offsets already applied stay as they are, and the later lines and
-        ' both saves do not run.
         Try
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
@@ -31,6 +28,9 @@ Partial Public Class FormMain
     ''' branch from the click before, and the two branches must stay exact mirrors of each other.
     ''' </summary>
     Private Sub cbxUILanguage_Click(sender As Object, e As EventArgs) Handles cbxUILanguage.Click
+        ' Any exception in the switch ends it at that step with nothing reported. The texts
+        ' already set and the offsets already applied stay as they are, and the later lines and
+        ' both saves do not run.
         Try
             ' The checked branch and the Else branch set the same controls in the same order. Any
             ' control added to one branch needs a matching line in the other, or its text will

@@ -90,11 +90,6 @@ Module Publics
                     End If
                 End If
             Next
-
-            Dim ssint As Integer = 0
-            For Each fff As Object In list
-                ssint += 1
-            Next
         Else
             ' An empty separator returns the whole string as one item.
             list.Add(theStr)

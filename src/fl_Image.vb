@@ -6,7 +6,7 @@ Module fl_Image
         Dim PixelGes(theLittleImg.Width, theLittleImg.Height) As Integer 'Gray con at position xy.'
         Dim PixelWei(theLittleImg.Width, theLittleImg.Height) As Integer 'Gray Weigth at position xy,as the before 1.2.3...'
         Dim xb, yb, xs, ys As Integer
-        Dim aPixel_BigImg_Get_EX As Long, aIMG_Racing As Point
+        Dim aPixel_BigImg_Get_EX As Long, aFoundPoint As Point
         '小图灰度化.'
         Dim PixelWei_Summ As Integer = 1
         For ys = 0 To theLittleImg.Height - 1
@@ -36,7 +36,7 @@ Module fl_Image
             Next
         Next
         '以上准备数据.'
-        aIMG_Racing = New Point(-1, -1)
+        aFoundPoint = New Point(-1, -1)
         For yb = 0 To theBigImg.Height - theLittleImg.Height
             For xb = 0 To theBigImg.Width - theLittleImg.Width
                 aPixel_BigImg_Get_EX = 0
@@ -49,12 +49,12 @@ Module fl_Image
                 ' little image's sum exactly. Each later hit overwrites the last, so the
                 ' bottom-most, then right-most, hit wins. With no hit the result stays (-1,-1).
                 If aPixel_BigImg_Get_EX = PixelGes_Multi_Ex_Summ Then
-                    aIMG_Racing.X = xb
-                    aIMG_Racing.Y = yb
+                    aFoundPoint.X = xb
+                    aFoundPoint.Y = yb
                 End If
             Next
         Next
-        Return aIMG_Racing
+        Return aFoundPoint
     End Function
     '从大图里寻找小图块，最附近的一个,返回查找到的小图块坐标xy，以左上角为起点的小图左上角顶点的相对大图的坐标。
     '（未完成直线寻找，速度慢，成功率比findimgInimg2好一点，但更慢。）
@@ -75,25 +75,23 @@ Module fl_Image
         Else
             theLittleImgMaxEdge = theLittleIMGSource.Width
         End If
-        Dim theSizeSroomSize As Single
+        Dim theScale As Single
         If theLittleImgMaxEdge <= theLittleImgMaxEdgeLong Then '如果长度小于等于要求长度.'
-            theSizeSroomSize = 1
+            theScale = 1
         Else
             ' Shrinks so the little image's longer edge equals the limit. A 40x30 icon with limit
             ' 15 gives 0.375, and an 800x600 screenshot becomes 300x225. A very thin picture can
             ' scale to zero height, and New Bitmap then throws.
-            theSizeSroomSize = theLittleImgMaxEdgeLong / theLittleImgMaxEdge
+            theScale = theLittleImgMaxEdgeLong / theLittleImgMaxEdge
         End If
-        Dim aBigIMG As New Bitmap(theBigIMGSource, theBigIMGSource.Width * theSizeSroomSize, theBigIMGSource.Height * theSizeSroomSize)
-        Dim aLittleIMG As New Bitmap(theLittleIMGSource, theLittleIMGSource.Width * theSizeSroomSize, theLittleIMGSource.Height * theSizeSroomSize)
+        Dim aBigIMG As New Bitmap(theBigIMGSource, theBigIMGSource.Width * theScale, theBigIMGSource.Height * theScale)
+        Dim aLittleIMG As New Bitmap(theLittleIMGSource, theLittleIMGSource.Width * theScale, theLittleIMGSource.Height * theScale)
         Dim aBigImgGray(aBigIMG.Width, aBigIMG.Height) As Integer
-        Dim aBigImgGraySum_B As Long = 0
         For yb = 0 To aBigIMG.Height - 1
             For xb = 0 To aBigIMG.Width - 1
                 ' Gray kept at 100 times scale (R*30+G*59+B*11, range 0..25500) to avoid
                 ' fractions. Only comparisons between these values are used.
                 aBigImgGray(xb, yb) = (aBigIMG.GetPixel(xb, yb).R * 30 + aBigIMG.GetPixel(xb, yb).G * 59 + aBigIMG.GetPixel(xb, yb).B * 11)
-                aBigImgGraySum_B = aBigImgGraySum_B + aBigImgGray(xb, yb)
             Next
         Next
         Dim aLittleImgGray(aLittleIMG.Width, aLittleIMG.Height) As Integer
@@ -132,38 +130,38 @@ Module fl_Image
                 ' Each window is thresholded at its own average, so a uniform brightness shift in
                 ' the big image leaves its foreground mask the same.
                 aLittleIMSum_Ave = aLittleImgGraySum / aLittleIMG.Height / aLittleIMG.Width  '计算小图平均灰度值.'
-                Dim aCharaChar(aLittleIMG.Width - 1, aLittleIMG.Height - 1) As Boolean '判断小图色块是否为前景.'
-                Dim aKeyCode_Num As Integer = 0 '原前景色的个数.'
+                Dim aWindowOutLine(aLittleIMG.Width - 1, aLittleIMG.Height - 1) As Boolean '判断小图色块是否为前景.'
+                Dim aWindowForeNum As Integer = 0 '原前景色的个数.'
                 '以下开始测试. 开始点:(xbb, ybb) 终止点: (xbb + aLittleIMG.Width, ybb + aLittleIMG.Height).
                 For ys = 0 To aLittleIMG.Height - 1
                     For xs = 0 To aLittleIMG.Width - 1 '判断小图色块是否为前景.'
                         If aBigImgGray(xbb + xs, ybb + ys) >= aLittleIMSum_Ave Then
-                            aCharaChar(xs, ys) = True : aKeyCode_Num += 1 '判断小图色块是否为前景.'
-                        Else : aCharaChar(xs, ys) = False
+                            aWindowOutLine(xs, ys) = True : aWindowForeNum += 1 '判断小图色块是否为前景.'
+                        Else : aWindowOutLine(xs, ys) = False
                         End If
                     Next
                 Next
 
                 '计算如当前位图的图形轮廓与要求的图型轮廓的相似率.'
-                Dim aColorColseNums As Integer = Math.Abs(aPrimitiveNum - aKeyCode_Num) '先计算前景色数量的差.'
+                Dim aForeNumDiff As Integer = Math.Abs(aPrimitiveNum - aWindowForeNum) '先计算前景色数量的差.'
 
-                Dim aWaterClear As Integer = 0
+                Dim aMatchNum As Integer = 0
                 ' Pre-check: the foreground counts may differ by less than 100 - theCorrecRate_100
                 ' percent of the area. A 15x12 window (180 px) at rate 77 passes with a difference
-                ' of 41 (22.8%) but not 42 (23.3%). A window that fails keeps aWaterClear at 0 and
+                ' of 41 (22.8%) but not 42 (23.3%). A window that fails keeps aMatchNum at 0 and
                 ' is rejected below.
-                If aColorColseNums / aLittleIMG.Width / aLittleIMG.Height * 100 < 100 - theCorrecRate_100 Then '前景色数量差在允许范围内时开始计算两图的对准色块的相似率.'
+                If aForeNumDiff / aLittleIMG.Width / aLittleIMG.Height * 100 < 100 - theCorrecRate_100 Then '前景色数量差在允许范围内时开始计算两图的对准色块的相似率.'
                     For ys = 0 To aLittleIMG.Height - 1
                         For xs = 0 To aLittleIMG.Width - 1
-                            If aLittleImgOutLine(xs, ys) = aCharaChar(xs, ys) Then aWaterClear = aWaterClear + 1
+                            If aLittleImgOutLine(xs, ys) = aWindowOutLine(xs, ys) Then aMatchNum = aMatchNum + 1
                         Next
                     Next
                 End If
                 ' Match rate is the share of pixels whose foreground flag agrees. In 180 px, 139
                 ' agreeing gives 77.2% and is accepted at rate 77.
-                If aWaterClear / aLittleIMG.Width / aLittleIMG.Height * 100 >= theCorrecRate_100 Then '纳入相似色块轮廓点到相似点集合.'
+                If aMatchNum / aLittleIMG.Width / aLittleIMG.Height * 100 >= theCorrecRate_100 Then '纳入相似色块轮廓点到相似点集合.'
                     Dim aXY_Correct As myLib_Data_Structure.CorrectPoint
-                    aXY_Correct.x = xbb : aXY_Correct.y = ybb : aXY_Correct.CRate = aWaterClear / aLittleIMG.Width / aLittleIMG.Height * 100
+                    aXY_Correct.x = xbb : aXY_Correct.y = ybb : aXY_Correct.CRate = aMatchNum / aLittleIMG.Width / aLittleIMG.Height * 100
                     aAllPoints_IMG_like.Add(aXY_Correct)
                 End If
                 If aBigIMG.Height - aLittleIMG.Height > 0 Then '如果最后要计算纵向值,用纵向值作为百分数基数.'
@@ -189,7 +187,7 @@ Module fl_Image
             Next
             ' Dividing by the scale maps back to source pixels. A hit at scaled x=30 with scale
             ' 0.375 becomes x=80.
-            aResult.X = aMaxCorrectPoint.x / theSizeSroomSize : aResult.Y = aMaxCorrectPoint.y / theSizeSroomSize
+            aResult.X = aMaxCorrectPoint.x / theScale : aResult.Y = aMaxCorrectPoint.y / theScale
         End If
         Return aResult
 
@@ -213,17 +211,17 @@ Module fl_Image
         Else
             aLittleImgMinEdge = theLittleIMGSource.Width
         End If
-        Dim theSizeSroomSize As Single
+        Dim theScale As Single
         If aLittleImgMinEdge <= theLittleScaleTo_EdgeLongLimit Then '如果长度小于等于要求长度.'
-            theSizeSroomSize = 1
+            theScale = 1
         Else
             ' Here the factor is min edge / limit and the images are divided by it. A 40x30 icon
             ' with limit 15 gives 2, so an 800x600 screenshot becomes 400x300 and the icon 20x15.
-            theSizeSroomSize = aLittleImgMinEdge / theLittleScaleTo_EdgeLongLimit
+            theScale = aLittleImgMinEdge / theLittleScaleTo_EdgeLongLimit
         End If
-        Dim aBigIMG As New Bitmap(theBigIMGSource, theBigIMGSource.Width / theSizeSroomSize, theBigIMGSource.Height / theSizeSroomSize)
+        Dim aBigIMG As New Bitmap(theBigIMGSource, theBigIMGSource.Width / theScale, theBigIMGSource.Height / theScale)
 
-        Dim aLittleIMG As New Bitmap(theLittleIMGSource, theLittleIMGSource.Width / theSizeSroomSize, theLittleIMGSource.Height / theSizeSroomSize)
+        Dim aLittleIMG As New Bitmap(theLittleIMGSource, theLittleIMGSource.Width / theScale, theLittleIMGSource.Height / theScale)
         ' VB array bounds are inclusive, so each array has one spare column and row. Reads at xs+1
         ' and ys+1 on the last pixel stay in range and see Color.Empty there.
         Dim aBigImgToPoint(aBigIMG.Width, aBigIMG.Height) As Color
@@ -315,44 +313,44 @@ Module fl_Image
         Next
 
         Dim aAllPoints_IMG_like As New ArrayList
-        Dim cProcess As Color = Color.FromArgb(255, 00, 0, 0)
+        Dim cOutline As Color = Color.FromArgb(255, 00, 0, 0)
 
-        ' bWidth is built from heights and drives the y loop, and bHeight drives the x loop. The
-        ' -1 leaves out the placement touching the bottom or right edge.
-        Dim bWidth As Integer = aBigIMG.Height - aLittleIMG.Height - 1
-        Dim bHeight As Integer = aBigIMG.Width - aLittleIMG.Width - 1
+        ' The -1 leaves out the placement touching the bottom or right edge.
+        Dim bHeight As Integer = aBigIMG.Height - aLittleIMG.Height - 1
+        Dim bWidth As Integer = aBigIMG.Width - aLittleIMG.Width - 1
         FormMain.ImgFindingDone = False
         '直线测试轮
-        For ybb = 0 To bWidth
-            For xbb = 0 To bHeight
-                Dim aWaterClear As Integer = 0, aSum_O As Integer = 0
+        For ybb = 0 To bHeight
+            For xbb = 0 To bWidth
+                Dim aLittleOutlineNum As Integer = 0, aMatchNum As Integer = 0
                 Dim cy1 As Integer = ybb, cy_2 As Integer = ybb + aLittleIMG.Height - 1
                 Dim cx1 As Integer = xbb, cx_2 As Integer = xbb + aLittleIMG.Width - 1
                 ' Skips the window's outer border. Only black pixels of the little outline are
-                ' counted (aWaterClear), and aSum_O counts those also black in the big outline.
+                ' counted (aLittleOutlineNum), and aMatchNum counts those also black in the big
+                ' outline.
                 For cy = cy1 To cy_2 - 1
                     For cx = cx1 + 1 To cx_2 - 1
-                        If aLittleImgOutLine(cx - xbb, cy - ybb) = cProcess Then
-                            If aBigImgOutLine(cx, cy) = cProcess Then
-                                aSum_O += 1
+                        If aLittleImgOutLine(cx - xbb, cy - ybb) = cOutline Then
+                            If aBigImgOutLine(cx, cy) = cOutline Then
+                                aMatchNum += 1
                             End If
-                            aWaterClear += 1
+                            aLittleOutlineNum += 1
                         End If
                     Next
                 Next
                 ' Rate 55 becomes 0.55, so 22 of 40 outline pixels matching is accepted. With no
                 ' black pixel in the little outline this is 0/0, which is NaN, and the window is
                 ' never added.
-                If aSum_O / aWaterClear >= theCorrecRate_100 / 100 Then '纳入相似色块轮廓点到相似点集合.'
+                If aMatchNum / aLittleOutlineNum >= theCorrecRate_100 / 100 Then '纳入相似色块轮廓点到相似点集合.'
                     Dim aXY_Correct As New myLib_Data_Structure.truXYZInt
                     ' Here the scale is at least 1, so multiplying returns source coordinates. z
                     ' keeps the percent as an integer.
-                    aXY_Correct.x = xbb * theSizeSroomSize : aXY_Correct.y = ybb * theSizeSroomSize : aXY_Correct.z = aSum_O / aWaterClear * 100
+                    aXY_Correct.x = xbb * theScale : aXY_Correct.y = ybb * theScale : aXY_Correct.z = aMatchNum / aLittleOutlineNum * 100
                     aAllPoints_IMG_like.Add(aXY_Correct)
                 End If
-                ' Progress goes by row and stays under 100 inside the loop. With bWidth 98, the
+                ' Progress goes by row and stays under 100 inside the loop. With bHeight 98, the
                 ' last row reports 99/100*100 = 99.
-                FormMain.ImgFindingPercent = (ybb + 1) / (bWidth + 2) * 100
+                FormMain.ImgFindingPercent = (ybb + 1) / (bHeight + 2) * 100
             Next
         Next
 
@@ -362,9 +360,9 @@ Module fl_Image
         theBigIMGSource.Dispose() : theLittleIMGSource.Dispose()
         Dim aIMGMax As New myLib_Data_Structure.truXYZInt : aIMGMax.z = 0
         If aAllPoints_IMG_like.Count > 0 Then
-            For Each aZ_MView As myLib_Data_Structure.truXYZInt In aAllPoints_IMG_like
-                If aZ_MView.z > aIMGMax.z Then
-                    aIMGMax.x = aZ_MView.x : aIMGMax.y = aZ_MView.y : aIMGMax.z = aZ_MView.z
+            For Each aPoint As myLib_Data_Structure.truXYZInt In aAllPoints_IMG_like
+                If aPoint.z > aIMGMax.z Then
+                    aIMGMax.x = aPoint.x : aIMGMax.y = aPoint.y : aIMGMax.z = aPoint.z
                 End If
             Next
             Dim aResult As New Point
@@ -395,14 +393,14 @@ Module fl_Image
         Else
             theLittleImgMaxEdge = theLittleIMGSource.Width
         End If
-        Dim theSizeSroomSize As Single
+        Dim theScale As Single
         If theLittleImgMaxEdge <= theLittleImgMaxEdgeLong Then '如果长度小于等于要求长度.'
-            theSizeSroomSize = 1
+            theScale = 1
         Else
-            theSizeSroomSize = theLittleImgMaxEdgeLong / theLittleImgMaxEdge
+            theScale = theLittleImgMaxEdgeLong / theLittleImgMaxEdge
         End If
-        Dim aBigIMG As New Bitmap(theBigIMGSource, theBigIMGSource.Width * theSizeSroomSize, theBigIMGSource.Height * theSizeSroomSize)
-        Dim aLittleIMG As New Bitmap(theLittleIMGSource, theLittleIMGSource.Width * theSizeSroomSize, theLittleIMGSource.Height * theSizeSroomSize)
+        Dim aBigIMG As New Bitmap(theBigIMGSource, theBigIMGSource.Width * theScale, theBigIMGSource.Height * theScale)
+        Dim aLittleIMG As New Bitmap(theLittleIMGSource, theLittleIMGSource.Width * theScale, theLittleIMGSource.Height * theScale)
         Dim aBigImgGray(aBigIMG.Width, aBigIMG.Height) As Integer '轮廓数组
         Dim aBigImgOutline(aBigIMG.Width, aBigIMG.Height) As Boolean
         For yb = 0 To aBigIMG.Height - 1
@@ -503,7 +501,7 @@ Module fl_Image
             For Each aEleY As myLib_Data_Structure.CorrectPoint In aAllPoints_IMG_like
                 If aEleY.CRate > aMaxCorrectPoint.CRate Then aMaxCorrectPoint = aEleY '记录最大百分率
             Next
-            aResult.X = aMaxCorrectPoint.x / theSizeSroomSize : aResult.Y = aMaxCorrectPoint.y / theSizeSroomSize
+            aResult.X = aMaxCorrectPoint.x / theScale : aResult.Y = aMaxCorrectPoint.y / theScale
         End If
         Return aResult
 
@@ -522,11 +520,9 @@ Module fl_Image
         If theRangeType = 1 Then '按给.
             ' Only theRangeType 1 is handled. Any other value skips the block and the function
             ' returns an empty Point (0,0), not (-1,-1).
-            Dim aSourcePic = New Bitmap(theRange, theRange)
             ' Captures a theRange-sized square whose bottom-left corner is the base point, so it
             ' covers the area up and to the right of it.
-            aSourcePic = CopyScreen(theControlForm, True, theBasePoint.X, theBasePoint.Y - theRange, theRange, theRange)
-            Dim aBigIMGSource As Bitmap = aSourcePic
+            Dim aBigIMGSource As Bitmap = CopyScreen(theControlForm, True, theBasePoint.X, theBasePoint.Y - theRange, theRange, theRange)
             Dim aLittleIMGSource As Bitmap = CType(Image.FromFile(theImgPathName), Bitmap)
             Dim aResult As New Point : aResult.X = -1 : aResult.Y = -1
             If aLittleIMGSource.Width > aBigIMGSource.Width Or aLittleIMGSource.Height > aBigIMGSource.Height Then
@@ -538,23 +534,21 @@ Module fl_Image
             Else
                 theLittleImgMaxEdge = aLittleIMGSource.Width
             End If
-            Dim theSizeSroomSize As Single
+            Dim theScale As Single
             If theLittleImgMaxEdge <= theLittleImgMaxEdgeLong Then '如果长度小于等于要求长度.'
-                theSizeSroomSize = 1
+                theScale = 1
             Else
-                theSizeSroomSize = theLittleImgMaxEdgeLong / theLittleImgMaxEdge
+                theScale = theLittleImgMaxEdgeLong / theLittleImgMaxEdge
             End If
             ' Scales theRange by the same factor as the images, so the distance test below
             ' compares values in the scaled pixel grid.
-            theRange = theRange * theSizeSroomSize
-            Dim aBigIMG As New Bitmap(aBigIMGSource, aBigIMGSource.Width * theSizeSroomSize, aBigIMGSource.Height * theSizeSroomSize)
-            Dim aLittleIMG As New Bitmap(aLittleIMGSource, aLittleIMGSource.Width * theSizeSroomSize, aLittleIMGSource.Height * theSizeSroomSize)
+            theRange = theRange * theScale
+            Dim aBigIMG As New Bitmap(aBigIMGSource, aBigIMGSource.Width * theScale, aBigIMGSource.Height * theScale)
+            Dim aLittleIMG As New Bitmap(aLittleIMGSource, aLittleIMGSource.Width * theScale, aLittleIMGSource.Height * theScale)
             Dim aBigImgGray(aBigIMG.Width, aBigIMG.Height) As Integer
-            Dim aBigImgGraySum_B As Long = 0
             For yb = 0 To aBigIMG.Height - 1
                 For xb = 0 To aBigIMG.Width - 1
                     aBigImgGray(xb, yb) = (aBigIMG.GetPixel(xb, yb).R * 30 + aBigIMG.GetPixel(xb, yb).G * 59 + aBigIMG.GetPixel(xb, yb).B * 11)
-                    aBigImgGraySum_B = aBigImgGraySum_B + aBigImgGray(xb, yb)
                 Next
             Next
             Dim aLittleImgGray(aLittleIMG.Width, aLittleIMG.Height) As Integer
@@ -587,26 +581,26 @@ Module fl_Image
                         Next
                     Next
                     aLittleIMSum_Ave = aLittleImgGraySum / aLittleIMG.Height / aLittleIMG.Width  '计算小图平均灰度值.'
-                    Dim aCharaChar(aLittleIMG.Width - 1, aLittleIMG.Height - 1) As Boolean '判断小图色块是否为前景.'
+                    Dim aWindowOutLine(aLittleIMG.Width - 1, aLittleIMG.Height - 1) As Boolean '判断小图色块是否为前景.'
                     '以下开始测试. 开始点:(xbb, ybb) 终止点: (xbb + aLittleIMG.Width, ybb + aLittleIMG.Height).
                     For ys = 0 To aLittleIMG.Height - 1
                         For xs = 0 To aLittleIMG.Width - 1 '判断小图色块是否为前景.'
                             If aBigImgGray(xbb + xs, ybb + ys) >= aLittleIMSum_Ave Then
-                                aCharaChar(xs, ys) = True '判断小图色块是否为前景.'
-                            Else : aCharaChar(xs, ys) = False
+                                aWindowOutLine(xs, ys) = True '判断小图色块是否为前景.'
+                            Else : aWindowOutLine(xs, ys) = False
                             End If
                         Next
                     Next
                     '计算如当前位图的图形轮廓与要求的图型轮廓的相似率.'
-                    Dim aWaterClear As Integer = 0
+                    Dim aMatchNum As Integer = 0
                     For ys = 0 To aLittleIMG.Height - 1
                         For xs = 0 To aLittleIMG.Width - 1
-                            If aLittleImgOutLine(xs, ys) = aCharaChar(xs, ys) Then aWaterClear = aWaterClear + 1
+                            If aLittleImgOutLine(xs, ys) = aWindowOutLine(xs, ys) Then aMatchNum = aMatchNum + 1
                         Next
                     Next
-                    If aWaterClear / aLittleIMG.Width / aLittleIMG.Height * 100 >= theCorrectRate_100 Then '纳入相似色块轮廓点到相似点集合.'
+                    If aMatchNum / aLittleIMG.Width / aLittleIMG.Height * 100 >= theCorrectRate_100 Then '纳入相似色块轮廓点到相似点集合.'
                         Dim aXY_Correct As myLib_Data_Structure.CorrectPoint
-                        aXY_Correct.x = xbb : aXY_Correct.y = ybb : aXY_Correct.CRate = aWaterClear / aLittleIMG.Width / aLittleIMG.Height * 100
+                        aXY_Correct.x = xbb : aXY_Correct.y = ybb : aXY_Correct.CRate = aMatchNum / aLittleIMG.Width / aLittleIMG.Height * 100
                         aAllPoints_IMG_like.Add(aXY_Correct)
                     End If
                     If aBigIMG.Height - aLittleIMG.Height > 0 Then '如果最后要计算纵向值,用纵向值作为百分数基数.'
@@ -633,7 +627,7 @@ Module fl_Image
                         aMaxCorrectPoint = aEleY '记录离基点最近的点
                     End If
                 Next
-                aResult.X = aMaxCorrectPoint.x / theSizeSroomSize + theBasePoint.X : aResult.Y = (aMaxCorrectPoint.y - theRange) / theSizeSroomSize + theBasePoint.Y
+                aResult.X = aMaxCorrectPoint.x / theScale + theBasePoint.X : aResult.Y = (aMaxCorrectPoint.y - theRange) / theScale + theBasePoint.Y
             End If
             Return aResult
         End If
@@ -643,9 +637,8 @@ Module fl_Image
         Dim aBigIMG As New Bitmap(CopyScreen(theControlForm, True, theOffsetX, theOffsetY, theWidth, theHeight))
         aBigIMG.Save(ResourceStrings.StringDecoder.Decode(2216), System.Drawing.Imaging.ImageFormat.Png)
         Dim aLittleIMG As Bitmap = CType(Image.FromFile(theLittleIMGFile), Bitmap)
-        Dim a As New Point : a.X = -1 : a.Y = -1
         '按Icon颜色轮廓图找图.
-        a = FindIMG_In_IMG3(aBigIMG, aLittleIMG, theLittleImgMaxEdgeLong, theCorrecRate_100:=FindIMG_theCorrecRate_100)
+        Dim a As Point = FindIMG_In_IMG3(aBigIMG, aLittleIMG, theLittleImgMaxEdgeLong, theCorrecRate_100:=FindIMG_theCorrecRate_100)
         If a.X > -1 Then
             a.X = theOffsetX + a.X : a.Y = theOffsetY + a.Y
         End If
@@ -666,8 +659,8 @@ Module fl_Image
         WindowHelper.SetWindowForeground(CStr(theHandle), 1)
         Dim aFormRec As Rectangle = WindowHelper.GetWinRec(theHandle)
         '定窗口显示采样区实际位置.
-        Dim aXYOnForm As Integer = aFormRec.Left + theOffsetX
-        Dim aYXOnForm As Integer = aFormRec.Top + theOffsetY
+        Dim aXOnForm As Integer = aFormRec.Left + theOffsetX
+        Dim aYOnForm As Integer = aFormRec.Top + theOffsetY
         Dim aWidthOnForm As Integer, aHeightOnForm As Integer
         ' A width or height of 0 means the whole window in that direction.
         If theWidth > 0 Then
@@ -681,12 +674,11 @@ Module fl_Image
             aHeightOnForm = aFormRec.Height
         End If
         '拷屏,
-        Dim aBigIMG As New Bitmap(CopyScreen(theControlForm, True, aXYOnForm, aYXOnForm, aWidthOnForm, aHeightOnForm))
+        Dim aBigIMG As New Bitmap(CopyScreen(theControlForm, True, aXOnForm, aYOnForm, aWidthOnForm, aHeightOnForm))
         Dim alittleIMG As New Bitmap(theLittleIMG)
-        Dim a As New Point(-1, -1)
-        a = FindIMG_In_IMG3(aBigIMG, alittleIMG, FindIMG_theLittleImgMaxEdgeLongLimit, theCorrecRate_100:=FindIMG_theCorrecRate_100)
+        Dim a As Point = FindIMG_In_IMG3(aBigIMG, alittleIMG, FindIMG_theLittleImgMaxEdgeLongLimit, theCorrecRate_100:=FindIMG_theCorrecRate_100)
         If a.X > -1 Then
-            a.X = aXYOnForm + a.X : a.Y = aYXOnForm + a.Y
+            a.X = aXOnForm + a.X : a.Y = aYOnForm + a.Y
         End If
         Return a
     End Function
@@ -708,10 +700,9 @@ Module fl_Image
 
     '获取缩小照片
     Function getLittleJpg_from_BigIMG(theSourceIMGPath As String, ByVal theNailWidth As Integer, ByVal theNailHeight As Integer, ByVal theThumbNailPath_toSave As String) As Boolean
-        Dim imageFile As String = theSourceIMGPath
         Dim img As System.Drawing.Image
         Try
-            img = System.Drawing.Image.FromFile(imageFile)
+            img = System.Drawing.Image.FromFile(theSourceIMGPath)
         Catch ex As Exception
             Return False
         End Try
@@ -758,7 +749,7 @@ Module fl_Image
     Function CopyScreenNoKey(ByVal theWidth As Integer, ByVal theHeight As Integer, ByRef theControlForm As Form, Optional ByVal MeHide As Boolean = True, Optional ByVal theX As Integer = 0, Optional ByVal theY As Integer = 0) As Bitmap
         If MeHide Then
             ' Hides the form and waits 500 ms so it is not in the capture.
-            theControlForm.Hide() : WaitingMillionSeconds(500)
+            theControlForm.Hide() : WaitingMilliSeconds(500)
         End If
         Dim sp As New Point(0, 0)
         ' Always copies the whole primary screen from (0,0), whatever the size and position
@@ -905,7 +896,6 @@ Module fl_Image
         ' Every file in the folder is opened as an image. A non-image file makes Image.FromFile
         ' throw OutOfMemoryException and ends the method before the description is rewritten.
         Dim aPaths() As String = IO.Directory.GetFiles(aFilesPath)
-        Dim xs As Integer = 0
         For Each JpgPath In aPaths
             Dim Img As System.Drawing.Image = System.Drawing.Image.FromFile(JpgPath)
             Dim aIMGWaterName As String = Replace(JpgPath, ResourceStrings.StringDecoder.Decode(2538) & fl_String.GetAfter(JpgPath, ResourceStrings.StringDecoder.Decode(2538)), ResourceStrings.StringDecoder.Decode(2544))
@@ -916,7 +906,6 @@ Module fl_Image
             ' Replaces every occurrence of the picture's path in the text, so the description
             ' points at the watermarked copies.
             theFullTxt = Replace(theFullTxt, JpgPath, aIMGWaterName)
-            xs += 1
         Next
         ' The description is overwritten only after all pictures are processed.
         Dim sw As New IO.StreamWriter(theIntroFilePath, False)

@@ -8,14 +8,14 @@ Module fl_Time
     ''' Waits theTimes tenths of a second.
     ''' </summary>
     Public Sub Waiting(ByVal theTimes As Single)
-        WaitingMillionSeconds(theTimes * 100)
+        WaitingMilliSeconds(theTimes * 100)
     End Sub
 
     Public Sub WaitingSeconds(ByVal theSeconds As Single)
-        WaitingMillionSeconds(theSeconds * 1000)
+        WaitingMilliSeconds(theSeconds * 1000)
     End Sub
 
-    Public Sub WaitingMillionSeconds(ByVal theMilliSeconds As Integer)
+    Public Sub WaitingMilliSeconds(ByVal theMilliSeconds As Integer)
         If System.Threading.Thread.CurrentThread.GetApartmentState() <> System.Threading.ApartmentState.STA Then
             System.Threading.Thread.Sleep(Math.Max(theMilliSeconds, 0))
             Exit Sub

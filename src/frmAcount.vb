@@ -18,8 +18,7 @@ Public Class frmAcount
                     myRestRequest.AddParameter("usermail", Trim(tbxUserMail.Text))
                     myRestRequest.AddParameter("userpassword", Trim(tbxPassWord.Text))
 
-                    Dim referMail As String = FormMain.theReferMail
-                    myRestRequest.AddParameter("usermailrefer", referMail)
+                    myRestRequest.AddParameter("usermailrefer", FormMain.theReferMail)
                     myRestRequest.AddParameter("systemlicense", FormMain.theHardwareID)
 
                     myRestClient.Timeout = 150000

@@ -35,10 +35,10 @@ Public Class frmFeedBack
                 ' 1,500,000 ms is 25 minutes.
                 client.Timeout = 1500000
                 Dim response As RestResponse = client.Execute(request)
-                Dim tempcate As String = response.Content
+                Dim theReply As String = response.Content
 
                 ' Only exactly wd=Y is success; any other body fails.
-                If tempcate = "wd=Y" Then
+                If theReply = "wd=Y" Then
                     ' Left 500 lies past the 380-wide form, hiding the box.
                     tbxOnly.Left = 500
                     Label1.Left = 165 : Label1.Top = 50
@@ -88,12 +88,12 @@ Public Class frmFeedBack
             client.Timeout = 1500000
             Dim response As RestResponse = client.Execute(request)
 
-            Dim tempcate As String = response.Content
+            Dim theReply As String = response.Content
 
             ' An earlier reply arrives as ry=R plus text; ry=Rthanks shows thanks.
-            If Microsoft.VisualBasic.Left(tempcate, 4) = "ry=R" Then
-                tempcate = Microsoft.VisualBasic.Right(tempcate, tempcate.Length - 4)
-                tbxOnly.Text = tempcate
+            If Microsoft.VisualBasic.Left(theReply, 4) = "ry=R" Then
+                theReply = Microsoft.VisualBasic.Right(theReply, theReply.Length - 4)
+                tbxOnly.Text = theReply
             End If
 
         Catch ex As Exception
